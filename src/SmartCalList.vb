@@ -168,7 +168,7 @@ Public Class SmartCalList
                 ' the centre, which makes a filled wedge. The loop variable is a Short, so
                 ' SubWideNO / 2 is rounded when it is converted.
                 For x = (SubWideNO / 2 - 6) To (SubWideNO / 2 + 6)
-                    g.DrawLine(p2, 6, (SubWideNO / 2), WideNO - 12, x)
+                    g.DrawLine(p2, 6, CInt(SubWideNO / 2), WideNO - 12, x)
 
 
                 Next

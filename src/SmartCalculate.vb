@@ -8,6 +8,7 @@ Imports System.Text
 ''' </summary>
 Public Class SmartCalculate
     'Indicate memory
+    <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
     Public Class MEMORYSTATUS 
        ''' <summary>
        ''' Fields are 32-bit and in the order of the native structure GlobalMemoryStatus fills in.

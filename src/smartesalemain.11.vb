@@ -5,8 +5,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class smartesalemain
     Inherits System.Windows.Forms.Form
 
-    Public Declare Sub GlobalMemoryStatus Lib "CoreDll.dll" (ByVal lpBuffer As MEMORYSTATUS)
-    Public Declare Function GetSystemMemoryDivision Lib "CoreDll.dll" (ByRef lpdwStorePages As Integer, ByRef lpdwRamPages As Integer, ByRef lpdwPageSize As Integer) As Integer
 
     Private Sub MenuItem44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem44.Click
         Dim k5 As Integer
@@ -663,6 +661,7 @@ Partial Public Class smartesalemain
     ''' Field order and 32-bit width follow the native MEMORYSTATUS layout that GlobalMemoryStatus
     ''' fills. Do not reorder or resize these fields.
     ''' </summary>
+    <StructLayout(LayoutKind.Sequential)> _
     Public Class MEMORYSTATUS
         Public dwLength As Integer
         Public dwMemoryLoad As Integer

@@ -279,6 +279,34 @@ Public Shared Function KernelIoControl(ByVal dwIoControlCode As Integer, _
     ''' </summary>
     Private Shared IOCTL_HAL_GET_DEVICEID As Integer = (((FILE_DEVICE_HAL) * 65536) Or ((FILE_ANY_ACCESS) * 16384) Or ((21) * 4) Or (METHOD_BUFFERED))
 
+    ''' <summary>
+    ''' Reads the DEVICE_ID structure from the HAL and returns its preset-ID bytes in hex, "-", then
+    ''' its platform-ID bytes in hex. The buffer grows to the size the HAL reports on error 122.
+    ''' </summary>
+    Friend Function GetDeviceID() As String
+        Dim OutBuff(19) As Byte
+        Dim dwOutBytes As Integer
+        Dim nError, i As Integer
+        BitConverter.GetBytes(OutBuff.Length).CopyTo(OutBuff, 0)
+        Do While Not KernelIoControl(IOCTL_HAL_GET_DEVICEID, IntPtr.Zero, 0, OutBuff, OutBuff.Length, dwOutBytes)
+            nError = Marshal.GetLastWin32Error()
+            If nError <> ERROR_INSUFFICIENT_BUFFER Then
+                Throw New System.ComponentModel.Win32Exception(nError)
+            End If
+            ReDim OutBuff(BitConverter.ToInt32(OutBuff, 0) - 1)
+            BitConverter.GetBytes(OutBuff.Length).CopyTo(OutBuff, 0)
+        Loop
+        ScreenBuff.Length = 0
+        For i = 0 To BitConverter.ToInt32(OutBuff, 8) - 1
+            ScreenBuff.Append(OutBuff(BitConverter.ToInt32(OutBuff, 4) + i).ToString("X2"))
+        Next
+        ScreenBuff.Append("-")
+        For i = 0 To BitConverter.ToInt32(OutBuff, 16) - 1
+            ScreenBuff.Append(OutBuff(BitConverter.ToInt32(OutBuff, 12) + i).ToString("X2"))
+        Next
+        Return ScreenBuff.ToString()
+    End Function
+
     Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem23 As System.Windows.Forms.MenuItem
