@@ -315,6 +315,7 @@ Partial Public Class smartesalemain
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton7)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton9)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton8)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBarButton1.ImageIndex = 0
         Me.ToolBarButton2.ImageIndex = 1

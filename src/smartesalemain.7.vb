@@ -113,7 +113,7 @@ Partial Public Class smartesalemain
                     VScrollBar2.Visible = False
                     VScrollBar3.Visible = True
                     VScrollBar3.Maximum = PictureBox2.Height - VScrollBar3.Height
-                    Menu = MainMenu5
+                    Menu = MainMenu8
                     ToolBarF()
 
                     ToolBar1.Buttons(1).Visible = True
