@@ -136,7 +136,7 @@ Partial Public Class smartesalemain
         Dim FiArrx, kL, strtext1 As String
         FiArrx = "                          "
         GotNo1 = 1
-        VScrollBar2.Value = ButtomRecord
+        VScrollBar2.Value = VScrollBar2.Maximum
         DR = LGrid1
         ' Reads at most 5120 bytes ending at LGrid1. If LGrid1 is 3000, tfx is -2120, so the read
         ' starts at 0 with length 3000.

@@ -45,6 +45,20 @@ Friend Module Ui
     End Function
 
     ''' <summary>
+    ''' Writes a dictionary file in the program's format: BOM, CR LF after every line, the entries
+    ''' (headword, translation) in the given order numbered from 1.
+    ''' </summary>
+    Public Sub WriteDictionary(ByVal name As String, ByVal language As String, ByVal mark As String, ByVal entries As IEnumerable(Of String()))
+        Dim text As New System.Text.StringBuilder
+        Dim n As Integer = 0
+        For Each entry As String() In entries
+            n += 1
+            text.Append(entry(0) & "  1" & Hex(n).PadLeft(6) & "=" & language & mark & entry(1) & vbCrLf)
+        Next
+        File.WriteAllText(name, text.ToString(), New System.Text.UTF8Encoding(True))
+    End Sub
+
+    ''' <summary>
     ''' Runs act and answers each message box it opens with answer; returns their texts in order.
     ''' </summary>
     Public Function Answering(ByVal answer As DialogResult, ByVal act As Action) As List(Of String)
