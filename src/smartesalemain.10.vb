@@ -88,11 +88,12 @@ Partial Public Class smartesalemain
         End If
         Dim dirPath As String
         ' The trailing backslash is dropped before building the DirectoryInfo. OpenDataDir itself
-        ' keeps it, because file names are appended to it directly.
-        If OpenDataDir.Substring(OpenDataDir.Length - 1) = "\" Then
+        ' keeps it, because file names are appended to it directly. An empty OpenDataDir is the
+        ' current folder.
+        If OpenDataDir.EndsWith("\") Then
             dirPath = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
         Else
-            dirPath = OpenDataDir
+            dirPath = OpenDataDir & "."
         End If
         ShowWaitCursor()
 
@@ -267,7 +268,7 @@ Partial Public Class smartesalemain
             zo1 = EditFillerText.Substring(0, zu1 + 3)
             Sevi11 = EditFillerText.Substring(zu3)
             Dim Ser2 As String = Hex(TimeSeqNo)
-            sr43.WriteLine(zo1 & Ser2 & Sevi11)
+            sr43.Write(zo1 & Ser2 & Sevi11 & vbCrLf)
             sr43.Close()
             ' The counter advances only after the line has been written.
             TimeSeqNo = TimeSeqNo + 1
@@ -341,10 +342,10 @@ Partial Public Class smartesalemain
             If DelAns1 <> 7 Then
                 File.Delete(FileHdelete)
                 Dim dirPath As String
-                If OpenDataDir.Substring(OpenDataDir.Length - 1) = "\" Then
+                If OpenDataDir.EndsWith("\") Then
                     dirPath = OpenDataDir.Substring(0, OpenDataDir.Length - 1)
                 Else
-                    dirPath = OpenDataDir
+                    dirPath = OpenDataDir & "."
                 End If
                 ShowWaitCursor()
                 Dim di As New IO.DirectoryInfo(dirPath)

@@ -274,7 +274,7 @@ Partial Public Class smartesalemain
                 ReadString1 = FillerSeq.Substring(0, k5)
                 TimeString1 = FillerSeq.Substring(k7)
                 ReadIntString = Hex(k + 1)
-                fw.WriteLine(ReadString1 & ReadIntString & TimeString1)
+                fw.Write(ReadString1 & ReadIntString & TimeString1 & vbCrLf)
                 sr23.Close()
             Else
                 Exit Do
@@ -381,7 +381,7 @@ Partial Public Class smartesalemain
             TimeString2 = EditFillerText.Substring(k1)
 
             ReadString = Hex(TimeSeqNo)
-            fw.WriteLine(TimeString & ReadString & TimeString2)
+            fw.Write(TimeString & ReadString & TimeString2 & vbCrLf)
             fw.Close()
             ' The counter advances only after the line has been written.
             TimeSeqNo = TimeSeqNo + 1
@@ -426,7 +426,7 @@ Partial Public Class smartesalemain
                 TimeString2 = TimeString.Substring(0, k + 3)
                 TimeString4 = TimeString.Substring(k1)
                 TimeString1 = Hex(TimeSeqNo)
-                fw.WriteLine(TimeString2 & TimeString1 & TimeString4)
+                fw.Write(TimeString2 & TimeString1 & TimeString4 & vbCrLf)
                 TimeSeqNo = TimeSeqNo + 1
             Loop
             sr23.Close()

@@ -492,7 +492,7 @@ Partial Public Class smartesalemain
         QuantityNO = 1
         WideNO = 672
         SubWideNO = 194
-        VScrollBar2.Maximum = ButtomRecord - 6
+        VScrollBar2.Maximum = Math.Max(ButtomRecord - 6, 0)
         VScrollBar2.Value = Countd1
 
         ITXT = FillerSeq
