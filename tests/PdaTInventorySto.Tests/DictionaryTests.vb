@@ -7,12 +7,6 @@ Public Class DictionaryTests
             Enumerable.Range(1, 40).Select(Function(i) {"word" & i.ToString("00"), "palabra " & i & If(i = 5 OrElse i = 20 OrElse i = 33, " zeta", "")}))
     End Sub
 
-    Private Shared Function OpenEnglishSpanish() As smartesalemain
-        Dim main As smartesalemain = StartMain()
-        main.MenuItem7.PerformClick()
-        Return main
-    End Function
-
     <Fact>
     Public Sub BothDirectionsOpenOnTheirFirstEntry()
         Using main As smartesalemain = OpenEnglishSpanish()

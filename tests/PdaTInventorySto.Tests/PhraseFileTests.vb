@@ -3,12 +3,6 @@ Imports PdaTInventorySto
 Public Class PhraseFileTests
     Private Shared ReadOnly Utf8Bom As New System.Text.UTF8Encoding(True)
 
-    Private Shared Function OpenEnglishSpanish() As smartesalemain
-        Dim main As smartesalemain = StartMain()
-        main.MenuItem7.PerformClick()
-        Return main
-    End Function
-
     Private Shared Sub WriteTwoEntries(ByVal name As String, ByVal word As String)
         WriteDictionary(name, "E", "(S)", {New String() {word & "a", "uno"}, New String() {word & "b", "dos"}})
     End Sub

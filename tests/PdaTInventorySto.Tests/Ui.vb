@@ -44,6 +44,13 @@ Friend Module Ui
         Return main
     End Function
 
+    ''' <summary>Starts the main window and opens Dictionary(En-Sp) from its menu.</summary>
+    Public Function OpenEnglishSpanish() As smartesalemain
+        Dim main As smartesalemain = StartMain()
+        main.MenuItem7.PerformClick()
+        Return main
+    End Function
+
     ''' <summary>
     ''' Writes a dictionary file in the program's format: BOM, CR LF after every line, the entries
     ''' (headword, translation) in the given order numbered from 1.
