@@ -1,5 +1,6 @@
 Imports PdaTInventorySto
 
+<Collection("Program")>
 Public Class CalculatorTests
     ''' <summary>The keypad's cells, row by row, as a user reads them.</summary>
     Private Shared ReadOnly Cells As String() = {

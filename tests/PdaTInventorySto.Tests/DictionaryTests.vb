@@ -1,5 +1,6 @@
 Imports PdaTInventorySto
 
+<Collection("Program")>
 Public Class DictionaryTests
     ''' <summary>Forty entries word01…word40; "zeta" stands in the translations of 5, 20 and 33.</summary>
     Private Shared Sub WriteFortyEntries()

@@ -2,6 +2,7 @@ Imports System.Runtime.InteropServices
 Imports Microsoft.Win32
 Imports PdaTInventorySto
 
+<Collection("Program")>
 Public Class MainWindowTests
     <Fact>
     Public Sub LanguageItemTranslatesTheMenusAndChecksItselfAlone()

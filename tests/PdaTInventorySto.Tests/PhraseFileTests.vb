@@ -1,5 +1,6 @@
 Imports PdaTInventorySto
 
+<Collection("Program")>
 Public Class PhraseFileTests
     Private Shared ReadOnly Utf8Bom As New System.Text.UTF8Encoding(True)
 

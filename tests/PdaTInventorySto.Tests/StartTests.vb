@@ -1,6 +1,7 @@
 Imports Microsoft.Win32
 Imports PdaTInventorySto
 
+<Collection("Program")>
 Public Class StartTests
     <Fact>
     Public Sub FirstStartShowsTheMenuTheTrialTitleAndTheAvailableMemory()

@@ -2,9 +2,6 @@ Imports System.Reflection
 Imports Microsoft.Win32
 Imports PdaTInventorySto
 
-' The forms share Module1's state and the current folder, so the tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Drives the program as a user does: a data folder as the start command gives it, the trial
 ''' that a first start opens, mouse and toolbar events, and the message boxes that appear.
@@ -113,3 +110,41 @@ Friend Module Ui
         Raise(main.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(main.ToolBar1.Buttons(index)))
     End Sub
 End Module
+
+''' <summary>
+''' The tests start the trial over in the registry; the user's own trial key is saved before
+''' them and put back after them.
+''' </summary>
+Public NotInheritable Class SavedTrialKey
+    Implements IDisposable
+
+    Private ReadOnly values As New Dictionary(Of String, Object)
+
+    Public Sub New()
+        Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(TrialKey & "\subkey")
+            If key IsNot Nothing Then
+                For Each name As String In key.GetValueNames()
+                    values(name) = key.GetValue(name)
+                Next
+            End If
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Registry.CurrentUser.DeleteSubKeyTree(TrialKey, False)
+        If values.Count > 0 Then
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(TrialKey & "\subkey")
+                For Each pair As KeyValuePair(Of String, Object) In values
+                    key.SetValue(pair.Key, pair.Value)
+                Next
+            End Using
+        End If
+    End Sub
+End Class
+
+' The forms share Module1's state and the current folder, so all tests are in this one
+' collection and run one at a time.
+<CollectionDefinition("Program")>
+Public NotInheritable Class ProgramCollection
+    Implements ICollectionFixture(Of SavedTrialKey)
+End Class
