@@ -59,10 +59,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub AStoredKeyIsRefusedWhenSubmittedAgain()
         NewDataFolder()
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(TrialKey & "\subkey")
-            key.SetValue("key", "00000000000000000000")
-            key.SetValue("date", Date.Today.ToString("yyyyMMdd"))
-        End Using
+        StoreTrial("00000000000000000000", Date.Today)
         Using main As New smartesalemain
             main.Show()
             Assert.Equal("Expired", main.Text)

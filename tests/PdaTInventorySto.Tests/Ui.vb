@@ -30,16 +30,19 @@ Friend Module Ui
     Public Function StartMain(Optional ByVal trialStart As Date? = Nothing) As smartesalemain
         NewDataFolder()
         Registry.CurrentUser.DeleteSubKeyTree(TrialKey, False)
-        If trialStart.HasValue Then
-            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(TrialKey & "\subkey")
-                key.SetValue("key", "")
-                key.SetValue("date", trialStart.Value.ToString("yyyyMMdd"))
-            End Using
-        End If
+        If trialStart.HasValue Then StoreTrial("", trialStart.Value)
         Dim main As New smartesalemain
         main.Show()
         Return main
     End Function
+
+    ''' <summary>Stores a licence key and the trial's start day as Load keeps them.</summary>
+    Public Sub StoreTrial(ByVal licenceKey As String, ByVal day As Date)
+        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(TrialKey & "\subkey")
+            key.SetValue("key", licenceKey)
+            key.SetValue("date", day.ToString("yyyyMMdd"))
+        End Using
+    End Sub
 
     ''' <summary>Starts the main window and opens Dictionary(En-Sp) from its menu.</summary>
     Public Function OpenEnglishSpanish() As smartesalemain
