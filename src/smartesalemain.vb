@@ -296,13 +296,18 @@ Public Shared Function KernelIoControl(ByVal dwIoControlCode As Integer, _
             ReDim OutBuff(BitConverter.ToInt32(OutBuff, 0) - 1)
             BitConverter.GetBytes(OutBuff.Length).CopyTo(OutBuff, 0)
         Loop
+        ' DEVICE_ID: size, preset-ID offset and length, platform-ID offset and length.
+        Dim dwPresetIDOffset As Integer = BitConverter.ToInt32(OutBuff, 4)
+        Dim dwPresetIDBytes As Integer = BitConverter.ToInt32(OutBuff, 8)
+        Dim dwPlatformIDOffset As Integer = BitConverter.ToInt32(OutBuff, 12)
+        Dim dwPlatformIDBytes As Integer = BitConverter.ToInt32(OutBuff, 16)
         ScreenBuff.Length = 0
-        For i = 0 To BitConverter.ToInt32(OutBuff, 8) - 1
-            ScreenBuff.Append(OutBuff(BitConverter.ToInt32(OutBuff, 4) + i).ToString("X2"))
+        For i = 0 To dwPresetIDBytes - 1
+            ScreenBuff.Append(OutBuff(dwPresetIDOffset + i).ToString("X2"))
         Next
         ScreenBuff.Append("-")
-        For i = 0 To BitConverter.ToInt32(OutBuff, 16) - 1
-            ScreenBuff.Append(OutBuff(BitConverter.ToInt32(OutBuff, 12) + i).ToString("X2"))
+        For i = 0 To dwPlatformIDBytes - 1
+            ScreenBuff.Append(OutBuff(dwPlatformIDOffset + i).ToString("X2"))
         Next
         Return ScreenBuff.ToString()
     End Function
