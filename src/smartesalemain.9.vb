@@ -144,6 +144,7 @@ Partial Public Class smartesalemain
         VScrollBar3.Visible = False
         EClo5 = 0
         Tab8 = 0
+        GotNo1 = 0
         ToolBar1.Buttons(0).Visible = False
         ToolBar1.Buttons(1).Visible = True
         ToolBar1.Buttons(2).Visible = True

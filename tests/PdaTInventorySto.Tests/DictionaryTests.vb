@@ -115,6 +115,8 @@ Public Class DictionaryTests
             main.MenuItem31.PerformClick()
             Assert.Equal(0, main.PictureBox2.Left)
             Assert.Same(main.MainMenu6, main.Menu)
+            main.TextBox41.Text = "word2"
+            Assert.Equal("Dic:20/40", main.Text)
             Toolbar(main, 1)
             Toolbar(main, 1)
             Assert.Equal(0, main.PictureBox2.Left)
