@@ -2,11 +2,12 @@
  * It is the device's own system, so it is replaced here by this small native library,
  * mapped for Mono from both names the code uses (see src/App.config).
  * It answers from this machine: the device ID from its machine id, the memory figures
- * from the kernel, and local memory from mmap below 2 GB (the callers read handles as Int32). */
+ * from the kernel, and local memory from mmap below 2 GB. */
 #define _GNU_SOURCE
 #include <errno.h>
 #include <stdint.h>
 #include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
 #include <sys/mman.h>
 #include <unistd.h>
@@ -106,42 +107,98 @@ int GetSystemMemoryDivision(int *store_pages, int *ram_pages, int *page_size)
     return 1;
 }
 
-/* Each block is its own mapping below 2 GB, its size kept in the 16 bytes before it. */
+/* Each block is its own mapping below 2 GB (the callers read handles as Int32). Where the
+ * headers have no MAP_32BIT (aarch64), an address hint below 2 GB is tried, checked, and
+ * moved on by 1 MB whenever the kernel places the block elsewhere. A table of the live blocks
+ * and their sizes tells a handed-out block from any other pointer. */
 #define LMEM_ZEROINIT 0x40
+#define ERROR_NOT_ENOUGH_MEMORY 8
+#define ERROR_INVALID_HANDLE 6
+#define LOW_LIMIT 0x80000000UL
+#define HINT_STEP 0x100000UL
+
+typedef struct { void *p; size_t size; } Block;
+static Block *blocks;
+static size_t live, room;
+
+static void *map_low(size_t size)
+{
+#ifdef MAP_32BIT
+    void *p = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+    return p == MAP_FAILED ? NULL : p;
+#else
+    static uintptr_t next = 0x10000000UL;
+    for (size_t tries = 0; tries < LOW_LIMIT / HINT_STEP; tries++) {
+        if (next < HINT_STEP || next + size > LOW_LIMIT) next = HINT_STEP;
+        void *p = mmap((void *)next, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS, -1, 0);
+        if (p != MAP_FAILED && (uintptr_t)p + size <= LOW_LIMIT) {
+            uintptr_t page = (uintptr_t)sysconf(_SC_PAGESIZE);
+            next = ((uintptr_t)p + size + page - 1) & ~(page - 1);
+            return p;
+        }
+        if (p != MAP_FAILED) munmap(p, size);
+        next += HINT_STEP;
+    }
+    return NULL;
+#endif
+}
+
+static Block *find(void *mem)
+{
+    for (size_t i = 0; i < live; i++)
+        if (blocks[i].p == mem) return &blocks[i];
+    return NULL;
+}
 
 void *LocalAlloc(int flags, int bytes)
 {
     (void)flags; /* mmap always gives zeroed memory */
-    size_t size = (size_t)(bytes < 0 ? 0 : bytes) + 16;
-    unsigned char *p = mmap(NULL, size, PROT_READ | PROT_WRITE,
-                            MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
-    if (p == MAP_FAILED) {
-        errno = 8; /* ERROR_NOT_ENOUGH_MEMORY */
+    size_t size = bytes > 0 ? (size_t)bytes : 1;
+    if (live == room) {
+        Block *more = realloc(blocks, (room ? room * 2 : 64) * sizeof *more);
+        if (more == NULL) {
+            errno = ERROR_NOT_ENOUGH_MEMORY;
+            return NULL;
+        }
+        blocks = more;
+        room = room ? room * 2 : 64;
+    }
+    void *p = map_low(size);
+    if (p == NULL) {
+        errno = ERROR_NOT_ENOUGH_MEMORY;
         return NULL;
     }
-    memcpy(p, &size, sizeof size);
-    return p + 16;
+    blocks[live].p = p;
+    blocks[live++].size = size;
+    return p;
 }
 
+/* NULL when freed; the pointer itself, with ERROR_INVALID_HANDLE, when it is no live block. */
 void *LocalFree(void *mem)
 {
     if (mem == NULL) return NULL;
-    unsigned char *p = (unsigned char *)mem - 16;
-    size_t size;
-    memcpy(&size, p, sizeof size);
-    return munmap(p, size) == 0 ? NULL : mem;
+    Block *b = find(mem);
+    if (b == NULL) {
+        errno = ERROR_INVALID_HANDLE;
+        return mem;
+    }
+    munmap(b->p, b->size);
+    *b = blocks[--live];
+    return NULL;
 }
 
 void *LocalReAlloc(void *mem, long long bytes, long long flags)
 {
     (void)flags;
-    if (mem == NULL) return NULL;
-    size_t old;
-    memcpy(&old, (unsigned char *)mem - 16, sizeof old);
+    Block *b = find(mem);
+    if (b == NULL) {
+        errno = ERROR_INVALID_HANDLE;
+        return NULL;
+    }
+    size_t old = b->size;
     void *moved = LocalAlloc(LMEM_ZEROINIT, (int)bytes);
     if (moved == NULL) return NULL;
-    size_t keep = old - 16 < (size_t)bytes ? old - 16 : (size_t)bytes;
-    memcpy(moved, mem, keep);
+    memcpy(moved, mem, old < (size_t)bytes ? old : (size_t)bytes);
     LocalFree(mem);
     return moved;
 }

@@ -131,5 +131,9 @@ Public Class MainWindowTests
         Assert.Equal(0L, Marshal.ReadInt64(number))
         MarshalPda.FreeHLocal(number)
         MarshalPda.FreeHLocal(IntPtr.Zero)
+
+        Dim foreign As New IntPtr(12345)
+        Assert.Equal(6, Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() MarshalPda.FreeHLocal(foreign)).NativeErrorCode)
+        Assert.Throws(Of OutOfMemoryException)(Sub() MarshalPda.ReAllocHLocal(foreign, 8))
     End Sub
 End Class
