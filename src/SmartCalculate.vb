@@ -961,6 +961,8 @@ Public Class SmartCalculate
             MsgBox(St2, 0, Smes1)
 
         End Try
+        ' A message box takes the focus; Label3 gets it back for Label3_KeyPress.
+        Label3.Focus()
 
     End Sub
 

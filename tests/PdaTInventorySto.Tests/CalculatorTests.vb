@@ -27,6 +27,16 @@ Public Class CalculatorTests
         Return calc.Label1.Text
     End Function
 
+    ''' <summary>The control that has the keyboard focus, where typed keys go; Nothing when none has.</summary>
+    Private Shared Function FocusedIn(ByVal parent As Control) As Control
+        If parent.Focused Then Return parent
+        For Each child As Control In parent.Controls
+            Dim found As Control = FocusedIn(child)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
     <Fact>
     Public Sub ArithmeticChainsLeftToRightWithClearAndEditKeys()
         Using main As smartesalemain = StartMain()
@@ -86,6 +96,9 @@ Public Class CalculatorTests
             Assert.Equal("3.14159265358982", Press(calc, "2"))
             Assert.Equal("2.4329020081E+18", Press(calc, "C", "20", "N!"))
             Assert.Equal({"Error:Cannot computing"}, Messages(Sub() Press(calc, "N+")))
+            Press(calc, "C")
+            Raise(If(FocusedIn(calc), calc), "OnKeyPress", New KeyPressEventArgs("7"c))
+            Assert.Equal("7", calc.Label1.Text)
         End Using
     End Sub
 
