@@ -155,13 +155,14 @@ void *LocalAlloc(int flags, int bytes)
     (void)flags; /* mmap always gives zeroed memory */
     size_t size = bytes > 0 ? (size_t)bytes : 1;
     if (live == room) {
-        Block *more = realloc(blocks, (room ? room * 2 : 64) * sizeof *more);
+        size_t more_room = room ? room * 2 : 64;
+        Block *more = realloc(blocks, more_room * sizeof *more);
         if (more == NULL) {
             errno = ERROR_NOT_ENOUGH_MEMORY;
             return NULL;
         }
         blocks = more;
-        room = room ? room * 2 : 64;
+        room = more_room;
     }
     void *p = map_low(size);
     if (p == NULL) {
