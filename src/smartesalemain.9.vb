@@ -172,6 +172,14 @@ Partial Public Class smartesalemain
             End If
 
         End If
+        If FillerS33 <> "" Then
+            ToolBar1.Buttons(6).Visible = False
+            ToolBar1.Buttons(7).Visible = False
+            ToolBar1.Buttons(8).Visible = False
+            Me.Menu = Me.MainMenu11
+            MenuItem49.Enabled = FillerTimeDir <> ""
+            MenuItem51.Enabled = FillerTimeDir <> ""
+        End If
         Me.TextBox41.Focus()
     End Sub
 

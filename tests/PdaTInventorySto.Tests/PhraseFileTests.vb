@@ -114,6 +114,9 @@ Public Class PhraseFileTests
             Assert.False(main.MenuItem51.Enabled)
 
             main.TextBox41.Text = "A"
+            Toolbar(main, 1)
+            main.MenuItem31.PerformClick()
+            Assert.Same(main.MainMenu11, main.Menu)
             main.MenuItem46.PerformClick()
             Assert.Same(main.MainMenu6, main.Menu)
             Assert.Equal("Dic:1/12", main.Text)
