@@ -354,6 +354,7 @@ Partial Public Class smartesalemain
         Dim Start1, Finish1, Start2, Find1, KB, KC, KD, KE, KF, ChangeId, ChangeId1 As Integer
         FiArrx = "                          "
 
+        sr23.Close()
         sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         ' File indices are one-based and Countd1 is zero-based, hence the +1; a key longer than
         ' six hex digits makes the padding Substring throw.
@@ -464,11 +465,13 @@ Partial Public Class smartesalemain
         Loop Until Start2 >= Finish1
         If KB = 1 Then
 
+            sr23.Close()
             sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             ' Find1 was left one byte before the LF, so +2 is the first byte of the matching line;
-            ' DgId1 keeps that offset for the click handler.
-            sr23.BaseStream.Position = Find1 + 2
-            DgId1 = Find1 + 2
+            ' the first line, where Find1 is 0, starts at byte 3. DgId1 keeps that offset for the
+            ' click handler.
+            DgId1 = Math.Max(Find1 + 2, 3)
+            sr23.BaseStream.Position = DgId1
             FillerSeq = sr23.ReadLine().ToString
         End If
     End Function
@@ -492,7 +495,11 @@ Partial Public Class smartesalemain
         QuantityNO = 1
         WideNO = 672
         SubWideNO = 194
+        ' A lower Maximum clamps the old Value, and VScrollBar2_ValueChanged copies that into
+        ' Countd1, so Countd1 is kept in A across the change.
+        A = Countd1
         VScrollBar2.Maximum = Math.Max(ButtomRecord - 6, 0)
+        Countd1 = A
         VScrollBar2.Value = Countd1
 
         ITXT = FillerSeq

@@ -255,10 +255,7 @@ Partial Public Class smartesalemain
                 DgId1 = 3
                 ' Redraws from the first record, but only when the file has records.
                 If ButtomRecord > 0 Then
-                    If ButtomRecord > 5 Then
-                        Countd1 = 0
-                        UpButtom = 0
-                    End If
+                    Countd1 = 0
                     FillerSeq = sr23.ReadLine.ToString ' Read line of text file
                     Call InitDraw31()
                 End If
@@ -326,6 +323,7 @@ Partial Public Class smartesalemain
                     Next
                     FillerI4 = FillerI2 - FillerI1 - 1
                     ReDim FillerByte(FillerI4)
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Seek(FillerI1 + 1, SeekOrigin.Begin)
                     sr23.BaseStream.Read(FillerByte, 0, FillerI4)
@@ -343,12 +341,14 @@ Partial Public Class smartesalemain
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Loop While FillerB2 + 1 < FillerE1
                 MString = MString & "/" & now.Second
+                sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 ' The record from the last probe is compared once more. It is either the last
                 ' entry below the key or the first entry at or above it.
                 If FillerI3 + 2 < sr23.BaseStream.Length Then
                     FillerI4 = FillerI2 - FillerI1 - 1
                     ReDim FillerByte(FillerI4)
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Seek(FillerI1 + 1, SeekOrigin.Begin)
                     sr23.BaseStream.Read(FillerByte, 0, FillerI4)
@@ -356,12 +356,14 @@ Partial Public Class smartesalemain
                     ' The probe was below the key, so the wanted word is the next line. The +2
                     ' steps over the CR LF pair.
                     If FillerI5 = -1 Then
+                        sr23.Close()
                         sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         sr23.BaseStream.Position = FillerI2 + 2
                         DgId1 = FillerI2 + 2
                         FillerS4 = sr23.ReadLine.ToString ' Read line of text file
                         FillerSeq = FillerS4
                     Else
+                        sr23.Close()
                         sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                         sr23.BaseStream.Position = FillerI1 + 1
                         DgId1 = FillerI1 + 1
@@ -396,13 +398,13 @@ Partial Public Class smartesalemain
                 Count = 0
                 ' Determine Position in file
                 Count = DataSeqNo - 1
-                ' The top row is clamped so the screen never scrolls past the last record, and
-                ' UpButtom marks the row within the screen. Example: ButtomRecord 100 and record
+                ' The top row is clamped so the screen never scrolls past the last record nor above the
+                ' first, and UpButtom marks the row within the screen. Example: ButtomRecord 100 and record
                 ' 98 give Count 97, top 94, UpButtom 3.
                 If Count < ButtomRecord - 6 Then
                     Countd1 = Count
                 Else
-                    Countd1 = ButtomRecord - 6
+                    Countd1 = Math.Max(ButtomRecord - 6, 0)
                     If Count > Countd1 Then
                         UpButtom = Count - Countd1
                     End If

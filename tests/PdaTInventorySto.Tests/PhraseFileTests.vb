@@ -37,6 +37,7 @@ Public Class PhraseFileTests
         Using main As smartesalemain = OpenEnglishSpanish()
             WriteTwoEntries("p.dtd", "read")
             WriteTwoEntries("p.dtc", "user")
+            main.TextBox41.Text = "ap"
             main.MenuItem11.PerformClick()
             main.TextBox2.Text = ""
             Assert.Equal({"File not found"}, Messages(Sub() main.MenuItem20.PerformClick()))
@@ -105,6 +106,10 @@ Public Class PhraseFileTests
             main.TextBox41.Text = "qqq"
             Assert.Equal({"Search text:qqq Not found"}, Messages(Sub() main.MenuItem44.PerformClick()))
 
+            main.TextBox41.Text = "o"
+            main.MenuItem44.PerformClick()
+            Assert.Equal("Dic:1/10", main.Text)
+            main.MenuItem46.PerformClick()
             main.TextBox41.Text = "ol"
             main.MenuItem44.PerformClick()
             Assert.Equal("sun  11=E(S)sol" & vbCrLf & "tree  12=E(S)árbol" & vbCrLf, File.ReadAllText("DicSearchResultList.dtc"))
@@ -117,6 +122,9 @@ Public Class PhraseFileTests
             Toolbar(main, 1)
             main.MenuItem31.PerformClick()
             Assert.Same(main.MainMenu11, main.Menu)
+            main.TextBox41.Text = "t"
+            Assert.Equal("Dic:2/2", main.Text)
+            Assert.StartsWith("W~Sun(E)", DisPlayNo(0))
             main.MenuItem46.PerformClick()
             Assert.Same(main.MainMenu6, main.Menu)
             Assert.Equal("Dic:1/12", main.Text)
