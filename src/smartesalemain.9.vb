@@ -398,9 +398,9 @@ Partial Public Class smartesalemain
                 Count = 0
                 ' Determine Position in file
                 Count = DataSeqNo - 1
-                ' The top row is clamped so the screen never scrolls past the last record nor above the
-                ' first, and UpButtom marks the row within the screen. Example: ButtomRecord 100 and record
-                ' 98 give Count 97, top 94, UpButtom 3.
+                ' The top row is clamped so the screen never scrolls past the last record nor above
+                ' the first, and UpButtom marks the row within the screen. Example: ButtomRecord 100
+                ' and record 98 give Count 97, top 94, UpButtom 3.
                 If Count < ButtomRecord - 6 Then
                     Countd1 = Count
                 Else
