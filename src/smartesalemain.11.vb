@@ -107,6 +107,7 @@ Partial Public Class smartesalemain
 
         ShowWaitCursor()
 
+        sr23.Close()
         sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         ' The result list is overwritten, not appended, on every search.
         fw = New StreamWriter(OpenDataDir & "DicSearchResultList.dtc", False, System.Text.Encoding.UTF8)
@@ -125,6 +126,7 @@ Partial Public Class smartesalemain
             ' start at 3, 100001 and 199999.
             k10 = 100000 - DirStr.Length + 1
             Do
+                sr23.Close()
                 sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 sr23.BaseStream.Seek(i, SeekOrigin.Begin)
                 sr23.BaseStream.Read(OutDirStr, 0, 100000)
@@ -184,6 +186,7 @@ Partial Public Class smartesalemain
                 i = i + k10
             Loop While i < i1
         Else
+            sr23.Close()
             sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             ReadString1 = DirS0.ToUpper
             UpDirStr = System.Text.Encoding.UTF8.GetBytes(ReadString1)
@@ -262,6 +265,7 @@ Partial Public Class smartesalemain
                         Exit For
                     End If
                 Next
+                sr23.Close()
                 sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 sr23.BaseStream.Position = (k10 + 1)
                 FillerSeq = sr23.ReadLine.ToString

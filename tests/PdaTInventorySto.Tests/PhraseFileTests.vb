@@ -84,6 +84,16 @@ Public Class PhraseFileTests
             main.MenuItem20.PerformClick()
             Assert.Equal("Dic:1/4", main.Text)
             Assert.StartsWith("W~Dog(E)~(S)perro~", DisPlayNo(3))
+
+            ' A search inside the open phrase file must let go of it before the next save.
+            main.TextBox41.Text = "o"
+            main.MenuItem44.PerformClick()
+            main.MenuItem46.PerformClick()
+            main.MenuItem11.PerformClick()
+            main.TextBox2.Text = "list"
+            main.MenuItem26.PerformClick()
+            main.TextBox41.Text = "tree"
+            Assert.Equal({"Save successful"}, Messages(Sub() main.MenuItem14.PerformClick()))
         End Using
     End Sub
 
