@@ -382,6 +382,8 @@ Public Class SmartCalList
 
 
         number = thisnumber
+        g.Dispose() : f.Dispose() : newFont.Dispose()
+        p1.Dispose() : p2.Dispose() : p3.Dispose() : myBrush.Dispose() : myBrush0.Dispose()
         f = Nothing
         g = Nothing
 

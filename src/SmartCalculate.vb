@@ -223,6 +223,7 @@ Public Class SmartCalculate
         End If
 
         PictureBox1.Image = Bmp2
+        g.Dispose()
         g = Nothing
 
     End Sub
@@ -314,9 +315,10 @@ Public Class SmartCalculate
 
         ' Cell from the touch point. With the box at 240 × 256, X 200 gives 200 × 1.03 / 40 =
         ' 5.15, column 5. Y 100 gives 100 × 1.06 / 42.67 ≈ 2.48, row 2. The cell is 2 × 6 + 5 =
-        ' 17, the '/' key.
-        x1 = Int(e.X * 1.03 / (PictureBox1.Width / 6))
-        y1 = Int(e.Y * 1.06 / (PictureBox1.Height / 6))
+        ' 17, the '/' key. The factors reach 6 near the right and lower edges, so column and row
+        ' stop at 5.
+        x1 = Math.Min(Int(e.X * 1.03 / (PictureBox1.Width / 6)), 5)
+        y1 = Math.Min(Int(e.Y * 1.06 / (PictureBox1.Height / 6)), 5)
 
         Dim Mc0, St1, sCom1, sCom2 As Double
         Dim Dot2 As Integer
@@ -354,6 +356,7 @@ Public Class SmartCalculate
                     CalListDrawNo(StartSeqNo) = Nothing
 
                     PictureBox1.Image = Bmp2
+                    g.Dispose()
                     g = Nothing
 
                     Mcom = 0
@@ -425,6 +428,7 @@ Public Class SmartCalculate
 
 
                         PictureBox1.Image = Bmp2
+                        g.Dispose()
                         g = Nothing
 
                         Dot2 = CheckCal(ComS)
@@ -555,6 +559,7 @@ Public Class SmartCalculate
                     CalListDrawNo(StartSeqNo) = Nothing
 
                     PictureBox1.Image = Bmp2
+                    g.Dispose()
                     g = Nothing
 
                     Mcom = 0
@@ -870,11 +875,10 @@ Public Class SmartCalculate
                     Sign1 = 1
 
                 ' Cells 0 to 2 take the sine, cosine and tangent of the display in degrees. Cell 3
-                ' is the natural log, cell 4 the base-10 log. CLng rounds the input to a whole
-                ' number first, so 30.4 is treated as 30.
+                ' is the natural log, cell 4 the base-10 log.
                 Case 0, 1, 2, 3, 4
                     MrOn3 = 0
-                    St1 = CLng(Label1.Text)
+                    St1 = CDbl(Label1.Text)
                     sCom1 = St1 / 180 * 3.1415926535898
 
 
@@ -1074,6 +1078,7 @@ Public Class SmartCalculate
         End If
 
         PictureBox1.Image = Bmp2
+        g5.Dispose()
         g5 = Nothing
 
     End Function
@@ -1245,12 +1250,8 @@ Public Class SmartCalculate
                 If St2 = 0 Then
                     ComS = "1"
                 Else
-                    St3 = St1
-                    ' Repeated multiplication: 2I3 runs the loop for 2 and 3, giving 2 × 2 × 2 =
-                    ' 8. Exponent 0 gives "1".
-                    For Dot2 = 2 To St2
-                        St3 = St3 * St1
-                    Next
+                    ' 2I3 gives 8, 2I-1 gives 0.5 and 4I0.5 gives 2. Exponent 0 gives "1".
+                    St3 = St1 ^ St2
 
 
                     ComS = CStr(St3)
@@ -1262,10 +1263,7 @@ Public Class SmartCalculate
                 If St2 = 0 Then
                     ComS = "1"
                 Else
-                    St3 = St1
-                    For Dot2 = 2 To St2
-                        St3 = St3 * St1
-                    Next
+                    St3 = St1 ^ St2
 
 
                     ComS = CStr(St3)
