@@ -49,7 +49,7 @@ Public NotInheritable Class MarshalPda
         Public Declare Function LocalAlloc Lib "coredll.dll" (ByVal uFlags As Integer, ByVal uBytes As Integer) As IntPtr
         Public Declare Function LocalFree Lib "coredll.dll" (ByVal hMem As IntPtr) As IntPtr
         Public Declare Function LocalReAlloc Lib "coredll.dll" (ByVal hMem As IntPtr, _
-                                            ByVal uBytes As Long, ByVal fuFlags As Long) As IntPtr
+                                            ByVal uBytes As Integer, ByVal fuFlags As Integer) As IntPtr
 
         Private Sub New()
         End Sub

@@ -188,7 +188,7 @@ void *LocalFree(void *mem)
     return NULL;
 }
 
-void *LocalReAlloc(void *mem, long long bytes, long long flags)
+void *LocalReAlloc(void *mem, int bytes, int flags)
 {
     (void)flags;
     Block *b = find(mem);
@@ -197,7 +197,7 @@ void *LocalReAlloc(void *mem, long long bytes, long long flags)
         return NULL;
     }
     size_t old = b->size;
-    void *moved = LocalAlloc(LMEM_ZEROINIT, (int)bytes);
+    void *moved = LocalAlloc(LMEM_ZEROINIT, bytes);
     if (moved == NULL) return NULL;
     memcpy(moved, mem, old < (size_t)bytes ? old : (size_t)bytes);
     LocalFree(mem);
