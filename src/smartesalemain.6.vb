@@ -562,7 +562,7 @@ Partial Public Class smartesalemain
                 coun1 = coun1 + 1
                 Ti = Ab - 1
             End If
-        Loop Until coun1 >= 6 Or Ab < 0
+        Loop Until coun1 >= 6 Or Ab <= 0
 
         If Ab < 0 Then
             Rd1 = 3

@@ -158,14 +158,14 @@ Partial Public Class smartesalemain
         br1 = arrs.Length() - 1
         CheckNumber = 0
         ' Walks back through the window one CRLF at a time; six breaks are needed so the last six
-        ' entries fill the view.
+        ' entries fill the view. A break at index 0 ends the walk, and the view starts after it.
         Do
             DX = arrs.LastIndexOf(ChrW(13) + Chr(10), br1)
             If DX > 0 Then
                 CheckNumber = CheckNumber + 1
                 br1 = DX - 1
             End If
-        Loop Until CheckNumber >= 6 Or DX < 0
+        Loop Until CheckNumber >= 6 Or DX <= 0
         ' Fewer than six breaks in the window means the list starts near the file head, so reading
         ' restarts at byte 3 rather than byte 0.
         If DX < 0 Then

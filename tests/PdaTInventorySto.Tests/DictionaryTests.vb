@@ -130,6 +130,16 @@ Public Class DictionaryTests
             main.MenuItem4.PerformClick()
             Assert.False(main.Panel13.Visible)
             Assert.Same(main.MainMenu1, main.Menu)
+
+            ' Entries 6 to 10 and 11 to 15 are 5118 bytes each, so the 5120 bytes that End and Up
+            ' read back from the top row begin with the CR LF they look for sixth.
+            WriteDictionary("E-SDalderixDic.dtb", "E", "(S)", Enumerable.Range(1, 16).Select(
+                Function(i) {"w" & i.ToString("00"), New String("x"c, If(i < 6 OrElse i = 16, 1, If(i Mod 5 = 0, 1003, 1005)))}))
+            main.MenuItem7.PerformClick()
+            Toolbar(main, 5)
+            Assert.Equal("Dic:11/16", main.Text)
+            Toolbar(main, 3)
+            Assert.Equal("Dic:6/16", main.Text)
         End Using
     End Sub
 
