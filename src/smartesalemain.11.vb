@@ -153,9 +153,10 @@ Partial Public Class smartesalemain
                         IStr = IStr + 1
                     Next
                     If IStr = DirStr.Length Then
-                        ' Stores at most 1025 offsets, indices 0 to 1024. Offsets at or past the
-                        ' file length are dropped. Later hits are still scanned over but not kept.
-                        If k <= 1024 And (i + Ipos) < i1 Then
+                        ' Stores at most 1025 offsets, indices 0 to 1024. A hit that runs past the
+                        ' file's end, into bytes left from the previous window, is dropped. Later
+                        ' hits are still scanned over but not kept.
+                        If k <= 1024 And (i + Ipos + DirStr.Length) <= i1 Then
                             TempDir(k) = (i + Ipos)
                             k = k + 1
                         End If
@@ -214,7 +215,7 @@ Partial Public Class smartesalemain
                         IStr = IStr + 1
                     Next
                     If IStr = DirStr.Length Then
-                        If k <= 1024 And (i + Ipos) < i1 Then
+                        If k <= 1024 And (i + Ipos + DirStr.Length) <= i1 Then
                             TempDir(k) = (i + Ipos)
                             k = k + 1
                         End If
