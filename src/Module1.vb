@@ -150,6 +150,7 @@ Module Module1
 			sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
 			Temp4 = sr.BaseStream.Length
 			
+			sr.Close()
 			sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
 			' Scanning starts at byte 3 to skip the UTF-8 byte order mark.
 			Temp5 = 3
@@ -182,6 +183,7 @@ Module Module1
                         ' so matches starting at or beyond the file length are rejected.
                         If Temp5 + TemEndCount < Temp4 Then
                             Temp3 = Temp5 + TemEndCount - 1
+                            sr.Close()
                             sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
                             ' Walks back to the preceding line feed. If none is found, the loop
                             ' ends with LinePos at 2, so reading starts at byte 3, the first line.
@@ -194,6 +196,7 @@ Module Module1
                             ' A fresh reader is used because StreamReader reads ahead into its
                             ' buffer. Moving BaseStream under a reader that has already read would
                             ' put ReadLine out of step.
+                            sr.Close()
                             sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
                             sr.BaseStream.Position = LinePos + 1
 

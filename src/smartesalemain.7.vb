@@ -473,6 +473,7 @@ Partial Public Class smartesalemain
                 SeekPos = 0
 
                 ShowWaitCursor()
+                sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 ' SeekPos holds the file length. It bounds the forward window loop and the CR
                 ' scan.
@@ -484,6 +485,7 @@ Partial Public Class smartesalemain
                 FindId = 3
 
                 Do
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
                     sr23.BaseStream.Seek(FindId, SeekOrigin.Begin)
@@ -527,6 +529,7 @@ Partial Public Class smartesalemain
                     ' StreamReader buffers ahead, so moving BaseStream.Position under a reader
                     ' that has already read would make ReadLine return stale text. A fresh reader
                     ' is opened before each positioned ReadLine.
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Position = FindId1 + 1
                     DgId1 = FindId1 + 1
@@ -660,6 +663,7 @@ Partial Public Class smartesalemain
                 SeekPos = 0
 
                 ShowWaitCursor()
+                sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 SeekPos = sr23.BaseStream.Length
 
@@ -688,6 +692,7 @@ Partial Public Class smartesalemain
                         FindId = 0
                     End If
 
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
                     sr23.BaseStream.Seek(FindId, SeekOrigin.Begin)
@@ -734,6 +739,7 @@ Partial Public Class smartesalemain
                             Exit For
                         End If
                     Next
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Position = FindId1 + 1
                     DgId1 = FindId1 + 1
@@ -765,6 +771,7 @@ Partial Public Class smartesalemain
 
                     Countd1 = 0
 
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
                     sr23.BaseStream.Position = 3
@@ -820,6 +827,7 @@ Partial Public Class smartesalemain
                 buffer23 = New [Byte](BufferAmount) {}
 
                 buffer23 = System.Text.Encoding.UTF8.GetBytes(DirS0)
+                sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 SeekPos = sr23.BaseStream.Length
                 DirS2 = Minute(Now) & ":" & Second(Now)
@@ -843,6 +851,7 @@ Partial Public Class smartesalemain
 
                 Do
 
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
 
                     sr23.BaseStream.Seek(FindId, SeekOrigin.Begin)
@@ -877,6 +886,7 @@ Partial Public Class smartesalemain
                     Next
 
 
+                    sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Position = FindId1 + 1
                     DgId1 = FindId1 + 1

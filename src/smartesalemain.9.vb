@@ -119,6 +119,7 @@ Partial Public Class smartesalemain
         Countd1 = 0
         DataSeqNo = 0
         ' File Open for reading
+        sr23.Close()
         sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         ' Offset 3 skips the UTF-8 byte order mark. DgId1 holds the byte offset of the line now
         ' shown.
@@ -249,6 +250,7 @@ Partial Public Class smartesalemain
         Else
             If Me.TextBox41.Text = "" Then
                 ' File Open for reading
+                sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 UpButtom = 0
                 Count = 0
