@@ -60,10 +60,12 @@ Public Class DataDrawinventory1
         Dim ColorNo As Int16
 
 
+        bmp3.Dispose()
         ' OpenDataDir must already end with a backslash. In Module1 it is set by FillerSeqNoAdd.
         bmp3 = New Bitmap(Module1.OpenDataDir & "Selectedbmp.bmp")
         font11 = New Font("Arial", 12, FontStyle.Regular)
         font22 = New Font("Arial", 12, FontStyle.Regular)
+        f.Dispose()
         f = New Font("Arial", 12, FontStyle.Regular)
         font33 = New Font("Arial", 12, FontStyle.Regular)
 
@@ -523,6 +525,7 @@ Public Class DataDrawinventory1
         ' constructions from clearing it again.
         If Module1.EClo3 = 0 Then
             graphicS1.FillRectangle(New SolidBrush(Color.White), 448, 0, 224, 1500)
+            f.Dispose()
             f = New Font("Arial", 14.0F, FontStyle.Regular)
 
             brush1 = New SolidBrush(Color.Red)
@@ -535,6 +538,8 @@ Public Class DataDrawinventory1
         ' not use f.
         f.Dispose()
 
+        bmp3.Dispose() : font11.Dispose() : font22.Dispose() : font33.Dispose()
+        pen.Dispose() : pen2.Dispose() : brush1.Dispose()
         graphicS1.Dispose()
     End Sub
     ''' <summary>

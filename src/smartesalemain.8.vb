@@ -697,6 +697,7 @@ Partial Public Class smartesalemain
         S2 = System.Drawing.Graphics.FromImage(Bmp2)
 
         DataDrawNoA2(A1).draw(S2)
+        S2.Dispose()
         PictureBox2.Image = Bmp2
 
         GotNo1 = 0

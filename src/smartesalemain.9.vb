@@ -671,6 +671,7 @@ Partial Public Class smartesalemain
             Gr.DrawString(KeyLetters.Substring(KeyNo + 14, 1), KeyFont, BlackBrush, KeyNo * KeyWidth + 3, PictureBox3.Height / 2 + OffsetY)
         Next
         Gr.Dispose()
+        KeyFont.Dispose() : BlackBrush.Dispose() : BlackPen.Dispose() : RedPen.Dispose()
         Return FillerBmp
     End Function
 End Class
