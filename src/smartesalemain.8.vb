@@ -518,7 +518,7 @@ Partial Public Class smartesalemain
                 If S9.Length > 1 Then
                     S9 = S94.ToUpper() + S9.Substring(1)
                 Else
-                    S9 = S94
+                    S9 = S94.ToUpper()
                 End If
             Case "3", "4"
                 If S9.IndexOf(" ") > 0 Then
@@ -578,7 +578,7 @@ Partial Public Class smartesalemain
                     If S9.Length > 1 Then
                         S9 = S94.ToUpper() + S9.Substring(1)
                     Else
-                        S9 = S94
+                        S9 = S94.ToUpper()
                     End If
                 Case "3", "4"
                     If S9.IndexOf(" ") > 0 Then
@@ -615,7 +615,7 @@ Partial Public Class smartesalemain
                         If S9.Length > 1 Then
                             S9 = S94.ToUpper() + S9.Substring(1)
                         Else
-                            S9 = S94
+                            S9 = S94.ToUpper()
                         End If
                     Case "3", "4"
                         If S9.IndexOf(" ") > 0 Then
@@ -667,7 +667,7 @@ Partial Public Class smartesalemain
                             If S9.Length > 1 Then
                                 S9 = S94.ToUpper() + S9.Substring(1)
                             Else
-                                S9 = S94
+                                S9 = S94.ToUpper()
                             End If
                         Case "3", "4"
                             If S9.IndexOf(" ") > 0 Then
