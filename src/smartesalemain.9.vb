@@ -469,8 +469,9 @@ Partial Public Class smartesalemain
             sr.Close()
             System.IO.File.Delete(OpenDataDir & "DalderixDicSearchtext.txt")
             ' Any earlier copy of the text is removed, then the text is put in front, so the list
-            ' runs from the most recent search and holds no duplicates.
-            Filler = Filler.Replace(FillerS, "")
+            ' runs from the most recent search and holds no duplicates. The commas on both sides
+            ' keep "at" from being cut out of "cat".
+            Filler = ("," & Filler).Replace("," & FillerS, ",").Substring(1)
             Filler = FillerS + Filler
             sw = New System.IO.StreamWriter(OpenDataDir & "DalderixDicSearchtext.txt", False, System.Text.Encoding.UTF8)
             sw.WriteLine(Filler)
