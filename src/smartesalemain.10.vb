@@ -61,7 +61,7 @@ Partial Public Class smartesalemain
             ' An empty character means backspace, which removes the character before the caret.
             If TextBox41.SelectionStart > 0 Then
                 If TextBox41.SelectionStart = 1 Then
-                    TextBox41.Text = ""
+                    TextBox41.Text = TextBox41.Text.Substring(1)
                 ElseIf TextBox41.SelectionStart = TextBox41.Text.Length Then
                     TextBox41.Text = TextBox41.Text.Substring(0, TextBox41.SelectionStart - 1)
                 Else
@@ -109,6 +109,7 @@ Partial Public Class smartesalemain
         'Set up a header for the columns in the listview
         'The user will be able to click on this to sort the column
         Filler = FillerSeqNoAdd("File", ThisYear)
+        ListView3.Columns.Clear()
         ListView3.Columns.Add(New ColHeader(Filler, 236, HorizontalAlignment.Left, True))
 
         For Each Fi In aryFi
@@ -196,7 +197,7 @@ Partial Public Class smartesalemain
         sr33 = New StreamWriter(OpenDataDir & "OpenPhrasetext.txt", False, System.Text.Encoding.UTF8)
         sr33.WriteLine(TextBox2.Text)
         sr33.Close()
-        If File.Exists(FillerTimeDir) = True Then
+        If File.Exists(FillerTimeDir) = True AndAlso FileLen(FillerTimeDir) > 2 Then
             sr23 = New StreamReader(FillerTimeDir, System.Text.Encoding.UTF8)
             ' The scan starts 3 bytes before the end, skipping the final line break, and walks
             ' back to the previous LF byte (10).
@@ -227,8 +228,8 @@ Partial Public Class smartesalemain
                 If zo1 <> "" Then Call HexCompute(zo1)
                 TimeSeqNo = Countd1 + 1
             Else
-                ' A last line of 5 characters or fewer, or a file that does not exist, restarts
-                ' the numbering at 1.
+                ' A last line of 5 characters or fewer, or a file that does not exist or is shorter
+                ' than its 3-byte mark, restarts the numbering at 1.
                 TimeSeqNo = 1
             End If
             sr23.Close()
@@ -361,6 +362,7 @@ Partial Public Class smartesalemain
                 'Set up a header for the columns in the listview
                 'The user will be able to click on this to sort the column
                 Filler = FillerSeqNoAdd("File", ThisYear)
+                ListView3.Columns.Clear()
                 ListView3.Columns.Add(New ColHeader(Filler, 236, HorizontalAlignment.Left, True))
                 For Each Fi In aryFi
                     Items = New String() {Fi.Name.ToString}
