@@ -26,7 +26,7 @@ Public Class DataDrawinventory1
 	''' </summary>
 	Sub New(ByVal thisnumber As Integer)
        
-        Dim j, k, i_Ans As Integer
+        Dim j, k As Integer
         Dim tempS1 As String
         Dim tempS2 As String
         Dim curX As Integer
@@ -37,15 +37,12 @@ Public Class DataDrawinventory1
         Dim DisPlayString1(40) As String
         Dim DisPlayString2(60) As String
         Dim picclass As Int16
-        Dim Aa As Int16
         Dim font22 As Font
-        Dim dx As Int16
         Dim font11 As Font
         Dim font33 As Font
         Dim pen As Pen
         Dim brush1 As SolidBrush
 
-        Dim brush2 As SolidBrush
         Dim br1 As Int32
         Dim br2 As Int32
         Dim p1 As Int32

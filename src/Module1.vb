@@ -83,15 +83,11 @@ Module Module1
     ''' side effect it sets OpenDataDir, and a missing file raises an exception.
     ''' </summary>
     Public Function FillerSeqNoAdd(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
-        Dim Contents As String
         Dim sr As StreamReader
-        Dim datatime As Date
-        Dim S11, S22, SeqNoNo, SeqNoLongStr As String
         Dim Enter1 As String = "                          "
 		Dim stringSequence() As Byte
 		Dim Enter(1) As Byte
 		Dim TemEndCount As Integer
-		Dim EndCount As Integer
 		Dim EndTemp As Integer
 		Dim Temp2 As Integer
 		Dim Temp3 As Integer
@@ -100,13 +96,7 @@ Module Module1
 		Dim TempS As String
 		Dim TempL As String
 		Dim TempStringL As String
-		Dim TmpOpenDataDir As String
-		Dim tempSeq1 As String
-		Dim TempLO As String
-		Dim TempSO As String
-		Dim tempString As String
 		Dim EndTemp1 As Integer
-		Dim TemEndCount1 As Integer
 		Dim Temp61 As Integer
 		Dim EndTemp11 As Integer
 		Dim TemEndCount11 As Integer
@@ -126,7 +116,6 @@ Module Module1
 			
 			Dim sBaseDirectorys As String
             
-			Dim sBaseDirectoryL As String
 			
 			sBaseDirectorys = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
 			' Keeps everything up to and including the last backslash, so OpenDataDir ends with

@@ -9,21 +9,12 @@ Partial Public Class smartesalemain
     Private Sub MenuItem44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem44.Click
         Dim k5 As Integer
         Dim k7 As Integer
-        Dim k8 As Integer
         Dim k10 As Integer
-        Dim k11 As Integer
-        Dim k13 As Integer
 
         Dim TimeString As String
         Dim TimeString1 As String
-        Dim TimeString2 As String
-        Dim TimeString3 As String
-        Dim TimeString4 As String
-        Dim TimeString5 As String
-        Dim NoReadLine As Integer
         Dim ReadIntString As String
         Dim ReadLine1 As String = "                          "
-        Dim ReadDirEditText As String
         Dim ReadString As String
         Dim Temp(1) As Byte
         Temp = System.Text.Encoding.UTF8.GetBytes(Chr(13))
@@ -48,7 +39,6 @@ Partial Public Class smartesalemain
 
 
         Dim Istart As Integer
-        Dim fr As StreamReader
         Dim fw As StreamWriter
         Dim ReadString1 As String
         Dim m As Integer
@@ -371,10 +361,7 @@ Partial Public Class smartesalemain
             ' Opens the target file in append mode, so earlier saved entries are kept.
             fw = New StreamWriter(FillerTimeDir, True, System.Text.Encoding.UTF8)
             Dim TimeString As String
-            Dim TimeString1 As String
             Dim TimeString2 As String
-            Dim TimeString3 As String
-            Dim TimeString4 As String
             TimeString = EditFillerText
             ' The same line layout as the result list applies. The prefix runs to three characters
             ' past the double space, the suffix runs from "=", and the new hex TimeSeqNo goes
@@ -403,7 +390,6 @@ Partial Public Class smartesalemain
         Dim TimeString As String
         Dim TimeString1 As String
         Dim TimeString2 As String
-        Dim TimeString3 As String
         Dim TimeString4 As String
         Dim k As Integer
         Dim k1 As Integer

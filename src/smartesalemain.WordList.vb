@@ -34,7 +34,7 @@ Partial Public Class smartesalemain
         Size = value.Length()
 
         Dim BB(Size) As Byte
-        Dim S1, BText, BText2 As String
+        Dim BText As String
         Dim Limt As Integer
 
         Limt = 0
@@ -131,7 +131,7 @@ Partial Public Class smartesalemain
     Public Function EndPos()
         Dim DP, DX, DR, tfx, LenF, br1, CheckNumber As Integer
 
-        Dim FiArr, TClass, arrs, fileDir As String
+        Dim FiArr, arrs As String
         Dim BB() As Byte
         Dim FiArrx, kL, strtext1 As String
         FiArrx = "                          "
@@ -263,7 +263,7 @@ Partial Public Class smartesalemain
 
     End Function
     Public Function DisDraw31()
-        Dim K3, FiArrx As String
+        Dim FiArrx As String
         FiArrx = "                          "
         Bmp2 = Nothing
         Bmp2 = New Bitmap(672, 1500)
@@ -285,7 +285,7 @@ Partial Public Class smartesalemain
     End Function
     Private Sub PictureBox2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseDown
         Dim YBot, XBot As Integer
-        Dim E1, C1, D1, arrange As Integer
+        Dim E1, C1, D1 As Integer
 
         ' Turns the tap into a row and a column by truncation: Y = 100 gives row 3, and only
         ' column 0 selects.
@@ -349,7 +349,7 @@ Partial Public Class smartesalemain
     End Sub
 
     Public Function BeInitDraw31()
-        Dim K3, K4, L4, K5, S5, S6, K6, SA2, kL, FiArrx, S7, SA7 As String
+        Dim K3, K4, K5, S5, S6, FiArrx, S7, SA7 As String
         Dim SA1() As Byte
         Dim Start1, Finish1, Start2, Find1, KB, KC, KD, KE, KF, ChangeId, ChangeId1 As Integer
         FiArrx = "                          "
@@ -480,11 +480,8 @@ Partial Public Class smartesalemain
         Dim A, A1 As Integer
         Dim X1 As Integer
 
-        Dim ITXT, A3, SA1, TClass As String
-        Dim arrs1 As String
-        Dim S1 As String
+        Dim ITXT As String
         Dim S2 As System.Drawing.Graphics
-        Dim BL2 As System.Drawing.Brush
         Dim Rand As New Random
         Dim S9, S91, S92, S93, S94, S95, s96 As String
         Dim DP1 As String()
