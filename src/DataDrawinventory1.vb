@@ -81,7 +81,7 @@ Public Class DataDrawinventory1
         ' Each row is picclass (32) pixels high, so six rows span y 0 to 192. The sky-blue fill
         ' starts one pixel below each divider, so the divider stays visible.
         For i = thisnumber To thisnumber + 5
-            graphics1.DrawLine(pen, 0, CType(CType((picclass * curY), Int16), Integer), 224, CType(CType((picclass * curY), Int16), Integer))
+            graphics1.DrawLine(pen, 0, picclass * curY, 224, picclass * curY)
             ' VB's <> treats Nothing as "", so empty and unset slots both leave the row blank
             ' apart from its divider.
             If Module1.DisPlayNo(i) <> "" Then
@@ -109,12 +109,12 @@ Public Class DataDrawinventory1
                 stringSize = graphicS1.MeasureString(DisPlayString1(1), f)
                 If DisPlayString1(0) = "B" Then
                     brush1 = New SolidBrush(Color.SkyBlue)
-                    graphicS1.FillRectangle(brush1, 0, (CType((picclass * curY), Int16)) + 1, 224, picclass - 1)
+                    graphicS1.FillRectangle(brush1, 0, picclass * curY + 1, 224, picclass - 1)
                 End If
                 If DisPlayString1(3) = "A" Then
                     ' The marker image is drawn at x 196, near the right edge of the 224-pixel
                     ' row.
-                    graphicS1.DrawImage(bmp3, 196, CType((picclass * curY), Int16) + 3)
+                    graphicS1.DrawImage(bmp3, 196, picclass * curY + 3)
                 End If
                 tempA = DisPlayString1(1)
                 ' Field 1 carries its language code in its last three characters. It must be at
@@ -140,7 +140,7 @@ Public Class DataDrawinventory1
                 ElseIf TempLeft = "(T)" Then
                     brush1 = New SolidBrush(Color.DarkGreen)
                 End If
-				graphicS1.DrawString(DisPlayString1(1), f, brush1, 1, CType((picclass * curY), Int16) + 0)
+				graphicS1.DrawString(DisPlayString1(1), f, brush1, 1, picclass * curY + 0)
                 tempA = DisPlayString1(2)
                 ' Field 2 carries its code in its first three characters instead, with the same
                 ' three-character minimum.
@@ -164,13 +164,13 @@ Public Class DataDrawinventory1
                 ElseIf TempLeft = "(T)" Then
                     brush1 = New SolidBrush(Color.DarkGreen)
                 End If
-				graphicS1.DrawString(DisPlayString1(2), f, brush1, 1, 15 + CType((picclass * curY), Int16))
+				graphicS1.DrawString(DisPlayString1(2), f, brush1, 1, 15 + picclass * curY)
             End If
             curY = curY + 1
         Next
 
-        graphicS1.DrawLine(Pen, 0, CType((picclass * curY), Int16), 224, CType((picclass * curY), Int16))
-        graphicS1.DrawLine(Pen, 0, 0, 0, CType((picclass * curY), Int16))
+        graphicS1.DrawLine(Pen, 0, picclass * curY, 224, picclass * curY)
+        graphicS1.DrawLine(Pen, 0, 0, 0, picclass * curY)
         graphicS1.FillRectangle(New SolidBrush(Color.White), 224, 0, 224, 1500)
 
         graphicS1.DrawRectangle(Pen, 225, 0, 223, 1498)

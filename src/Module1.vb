@@ -189,7 +189,7 @@ Module Module1
                             sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
                             sr.BaseStream.Position = LinePos + 1
 
-                            TempS = CType(sr.ReadLine.ToString, String)
+                            TempS = sr.ReadLine.ToString
                             ' The marker must sit past index 0. The text between the preceding "~"
                             ' and the marker is returned, so "~chat(F)~" with "(F)" gives "chat".
                             ' Only the first key match in the file is used.

@@ -398,7 +398,7 @@ Partial Public Class smartesalemain
             Dim File1 As String
             File1 = OpenDataDir & ListView3.Items(LView1).SubItems(0).Text
 
-            ItemStrng = CStr(File.GetLastWriteTime(File1).Date.Year.ToString) + "/" + CStr(File.GetLastWriteTime(File1).Date.Month.ToString) + "/" + CStr(File.GetLastWriteTime(File1).Date.Day.ToString)
+            ItemStrng = File.GetLastWriteTime(File1).Date.Year.ToString + "/" + File.GetLastWriteTime(File1).Date.Month.ToString + "/" + File.GetLastWriteTime(File1).Date.Day.ToString
             Dim FileInfo1 As New IO.FileInfo(File1)
             Dim FileSize1, Countf1, Countf2 As Integer
             FileSize1 = FileInfo1.Length
