@@ -43,8 +43,8 @@ Public Class SmartCalculate
     Dim ComS As String
     ''' <summary>
     ''' Set to 1 once InitDraw has drawn all 36 keys; after that InitDraw repaints only the previous
-    ''' and the current cell. picturebox1_MouseUp, sdd and ComputeNumber each declare a local Dot2
-    ''' that hides this field.
+    ''' and the current cell. picturebox1_MouseUp, HighlightOperatorKeys and ComputeNumber each
+    ''' declare a local Dot2 that hides this field.
     ''' </summary>
     Dim Dot2 As Integer
     ''' <summary>
@@ -170,7 +170,7 @@ Public Class SmartCalculate
 
         Bmp2 = Nothing
         Bmp2 = New Bitmap(240, 232)
-        ComYearMonth(1, 2, 3)
+        FillKeyLabels(1, 2, 3)
         InitDraw()
         Panel3.Location = New Point(0, 34)
         Panel3.Visible = True
@@ -232,7 +232,7 @@ Public Class SmartCalculate
     ''' Fills DisPlayNo 0–35 from a 36-character string, one character per cell. The string must
     ''' keep exactly 36 characters or Substring throws. The parameters are not used.
     ''' </summary>
-    Private Sub ComYearMonth(ByVal Cyear As Integer, ByVal Cmonth As Integer, ByVal Cday As Integer)
+    Private Sub FillKeyLabels(ByVal Cyear As Integer, ByVal Cmonth As Integer, ByVal Cday As Integer)
         Dim k As Long
         Dim DisPlayNO1 As String
         DisPlayNO1 = "ABDFG%HIJKLNMR789/P^456*\#123-EC0.=+"
@@ -279,8 +279,8 @@ Public Class SmartCalculate
     ''' <summary>
     ''' Returns the pending operator in ComS as a code: 1 '@' add, 2 '^' subtract, 3 '*', 4 '/', 5
     ''' 'I' power, 6 'N' remainder, and 0 when none is pending. If more than one marker were
-    ''' present, the first in this order wins. sdd maps the codes back to keys 35, 29, 23, 17, 7 and
-    ''' 11.
+    ''' present, the first in this order wins. HighlightOperatorKeys maps the codes back to keys 35,
+    ''' 29, 23, 17, 7 and 11.
     ''' </summary>
     Function CheckCal(ByVal sTr As String) As Int16
 
@@ -329,7 +329,7 @@ Public Class SmartCalculate
             ' Keep the old cell in Dot3 before StartSeqNo changes; InitDraw repaints both.
             Dot3 = StartSeqNo
             StartSeqNo = y1 * 6 + x1
-            ComYearMonth(1, 2, 3)
+            FillKeyLabels(1, 2, 3)
             InitDraw()
             Select Case StartSeqNo
 
@@ -947,7 +947,7 @@ Public Class SmartCalculate
             End Select
 
             ' Runs after every case so the operator highlight matches ComS as just updated.
-            sdd()
+            HighlightOperatorKeys()
 
             ' A display starting with "." gets a leading "0" and is then cut to 16 characters.
             If Label1.Text.Substring(0, 1) = "." Then
@@ -976,7 +976,7 @@ Public Class SmartCalculate
     ''' operator, with MrOn2 back to 0. Each later draw overwrites the earlier one on Bmp2, so this
     ''' order decides how each key ends up.
     ''' </summary>
-    Function sdd()
+    Function HighlightOperatorKeys()
 
         '17 /
         '23 *
