@@ -9,7 +9,7 @@ Partial Public Class smartesalemain
         Dim Fren As String
         Dim xTSr As Object
         Dim ByteRead(20) As Integer
-        FillerS33 = ""
+        ResultListReturnFile = ""
         Dim Fring, Fill2, SfileStr As String
         Dim OpenFileWriter As StreamWriter
         Dim y As Object = (2 + 1)

@@ -66,8 +66,8 @@ Partial Public Class smartesalemain
         End If
         DataLong33 = Countd1
         ' Bottom Record stored
-        ButtomRecord = DataLong33
-        ButtomRecord6 = DataLong33 + 1
+        BottomRecord = DataLong33
+        BottomRecord6 = DataLong33 + 1
         sr23.Close()
         objPic.X = 0
         objPic.Y = 0
@@ -100,22 +100,22 @@ Partial Public Class smartesalemain
             ToolBar1.Buttons(6).Visible = False
             ToolBar1.Buttons(7).Visible = False
             ToolBar1.Buttons(8).Visible = False
-            ' Saving to a phrase file is enabled only when FillerTimeDir is set. The direction
+            ' Saving to a phrase file is enabled only when PhraseSaveFile is set. The direction
             ' menus clear it.
-            If FillerTimeDir = "" Then
+            If PhraseSaveFile = "" Then
                 MenuItem14.Enabled = False
             Else
                 MenuItem14.Enabled = True
             End If
         Else
-            If FillerTimeDir = "" Then
+            If PhraseSaveFile = "" Then
                 MenuItem14.Enabled = False
             Else
                 MenuItem14.Enabled = True
             End If
         End If
         Me.TextBox41.Text = ""
-        UpButtom = 0
+        SelectedRow = 0
         Countd1 = 0
         DataSeqNo = 0
         ' File Open for reading
@@ -160,26 +160,26 @@ Partial Public Class smartesalemain
             ToolBar1.Buttons(6).Visible = False
             ToolBar1.Buttons(7).Visible = False
             ToolBar1.Buttons(8).Visible = False
-            If FillerTimeDir = "" Then
+            If PhraseSaveFile = "" Then
                 MenuItem14.Enabled = False
             Else
                 MenuItem14.Enabled = True
             End If
         Else
-            If FillerTimeDir = "" Then
+            If PhraseSaveFile = "" Then
                 MenuItem14.Enabled = False
             Else
                 MenuItem14.Enabled = True
             End If
 
         End If
-        If FillerS33 <> "" Then
+        If ResultListReturnFile <> "" Then
             ToolBar1.Buttons(6).Visible = False
             ToolBar1.Buttons(7).Visible = False
             ToolBar1.Buttons(8).Visible = False
             Me.Menu = Me.MainMenu11
-            MenuItem49.Enabled = FillerTimeDir <> ""
-            MenuItem51.Enabled = FillerTimeDir <> ""
+            MenuItem49.Enabled = PhraseSaveFile <> ""
+            MenuItem51.Enabled = PhraseSaveFile <> ""
         End If
         Me.TextBox41.Focus()
     End Sub
@@ -252,11 +252,11 @@ Partial Public Class smartesalemain
                 ' File Open for reading
                 sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
-                UpButtom = 0
+                SelectedRow = 0
                 Count = 0
                 DgId1 = 3
                 ' Redraws from the first record, but only when the file has records.
-                If ButtomRecord > 0 Then
+                If BottomRecord > 0 Then
                     Countd1 = 0
                     FillerSeq = sr23.ReadLine.ToString ' Read line of text file
                     Call InitDraw31()
@@ -396,19 +396,19 @@ Partial Public Class smartesalemain
                 End If
                 DataSeqNo = Countd1
                 Countd1 = FillerI3
-                UpButtom = 0
+                SelectedRow = 0
                 Count = 0
                 ' Determine Position in file
                 Count = DataSeqNo - 1
                 ' The top row is clamped so the screen never scrolls past the last record nor above
-                ' the first, and UpButtom marks the row within the screen. Example: ButtomRecord 100
-                ' and record 98 give Count 97, top 94, UpButtom 3.
-                If Count < ButtomRecord - 6 Then
+                ' the first, and SelectedRow marks the row within the screen. Example: BottomRecord
+                ' 100 and record 98 give Count 97, top 94, SelectedRow 3.
+                If Count < BottomRecord - 6 Then
                     Countd1 = Count
                 Else
-                    Countd1 = Math.Max(ButtomRecord - 6, 0)
+                    Countd1 = Math.Max(BottomRecord - 6, 0)
                     If Count > Countd1 Then
-                        UpButtom = Count - Countd1
+                        SelectedRow = Count - Countd1
                     End If
                     Call BeInitDraw31()
                 End If
@@ -520,7 +520,7 @@ Partial Public Class smartesalemain
     ''' </summary>
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         DirS0 = ""
-        FillerTimeDir = ""
+        PhraseSaveFile = ""
         Eclo111 = 1
 
         ShowWaitCursor()
@@ -562,7 +562,7 @@ Partial Public Class smartesalemain
 
     Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         DirS0 = ""
-        FillerTimeDir = ""
+        PhraseSaveFile = ""
         Eclo111 = 2
 
         ShowWaitCursor()

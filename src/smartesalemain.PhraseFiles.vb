@@ -193,12 +193,12 @@ Partial Public Class smartesalemain
             Exit Sub
         End If
         Panel6.Visible = False
-        FillerTimeDir = OpenDataDir & TextBox2.Text & ".dtc"
+        PhraseSaveFile = OpenDataDir & TextBox2.Text & ".dtc"
         sr33 = New StreamWriter(OpenDataDir & "OpenPhrasetext.txt", False, System.Text.Encoding.UTF8)
         sr33.WriteLine(TextBox2.Text)
         sr33.Close()
-        If File.Exists(FillerTimeDir) = True AndAlso FileLen(FillerTimeDir) > 2 Then
-            sr23 = New StreamReader(FillerTimeDir, System.Text.Encoding.UTF8)
+        If File.Exists(PhraseSaveFile) = True AndAlso FileLen(PhraseSaveFile) > 2 Then
+            sr23 = New StreamReader(PhraseSaveFile, System.Text.Encoding.UTF8)
             ' The scan starts 3 bytes before the end, skipping the final line break, and walks
             ' back to the previous LF byte (10).
             Dim StPtr As Integer = CType(sr23.BaseStream.Length - 3, Int32)
@@ -226,15 +226,15 @@ Partial Public Class smartesalemain
                 ' Countd1 is cleared because HexCompute's result is read back from it.
                 Countd1 = 0
                 If zo1 <> "" Then Call HexCompute(zo1)
-                TimeSeqNo = Countd1 + 1
+                NextPhraseNo = Countd1 + 1
             Else
                 ' A last line of 5 characters or fewer, or a file that does not exist or is shorter
                 ' than its 3-byte mark, restarts the numbering at 1.
-                TimeSeqNo = 1
+                NextPhraseNo = 1
             End If
             sr23.Close()
         Else
-            TimeSeqNo = 1
+            NextPhraseNo = 1
         End If
         InCode = 3
         If Eclo111 = 1 Then
@@ -250,29 +250,29 @@ Partial Public Class smartesalemain
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
         Dim sr43 As StreamWriter
-        ' FillerTimeDir is empty until a save file is chosen, and deleting a file or choosing the
+        ' PhraseSaveFile is empty until a save file is chosen, and deleting a file or choosing the
         ' plain dictionary clears it again.
-        If FillerTimeDir = "" Then
+        If PhraseSaveFile = "" Then
             Filler = FillerSeqNoAdd("File not found", ThisYear)
             MsgBox(Filler, , Smes1)
             Exit Sub
         End If
         Try
-            sr43 = New System.IO.StreamWriter(FillerTimeDir, True, System.Text.Encoding.UTF8)
+            sr43 = New System.IO.StreamWriter(PhraseSaveFile, True, System.Text.Encoding.UTF8)
             Dim zo1 As String = EditFillerText
             Dim zu1, zu3 As Integer
             Dim Sevi11 As String
             zu1 = EditFillerText.IndexOf("  ")
             zu3 = EditFillerText.IndexOf("=")
             ' The saved line keeps the text up to the double space plus one character, then the
-            ' new hex number, then everything from "=" on. With TimeSeqNo = 32 it writes "20".
+            ' new hex number, then everything from "=" on. With NextPhraseNo = 32 it writes "20".
             zo1 = EditFillerText.Substring(0, zu1 + 3)
             Sevi11 = EditFillerText.Substring(zu3)
-            Dim Ser2 As String = Hex(TimeSeqNo)
+            Dim Ser2 As String = Hex(NextPhraseNo)
             sr43.Write(zo1 & Ser2 & Sevi11 & vbCrLf)
             sr43.Close()
             ' The counter advances only after the line has been written.
-            TimeSeqNo = TimeSeqNo + 1
+            NextPhraseNo = NextPhraseNo + 1
             Filler = FillerSeqNoAdd("Save successful", ThisYear)
             MsgBox(Filler, , Smes1)
         Catch ex As Exception
@@ -299,7 +299,7 @@ Partial Public Class smartesalemain
         Panel6.Visible = False
         DirS0 = ""
         ' Unlike the other return to the dictionary, this one stops saving into the chosen file.
-        FillerTimeDir = ""
+        PhraseSaveFile = ""
         InCode = 3
         If Eclo111 = 1 Then
             OpenTextDir1 = OpenDataDir & "E-SDalderixDic.dtb"
@@ -379,7 +379,7 @@ Partial Public Class smartesalemain
                 Call ShowWaitCursor1()
                 ' Cleared so that a later save cannot append to, and so recreate, the deleted
                 ' file.
-                FillerTimeDir = ""
+                PhraseSaveFile = ""
             End If
         End If
     End Sub

@@ -296,9 +296,9 @@ Partial Public Class smartesalemain
         End If
         DirS0 = ""
         InCode = 3
-        ' Keeps the dictionary path in FillerS33 so that MenuItem46 can switch back to it. The
-        ' result list becomes the open file.
-        FillerS33 = OpenTextDir1
+        ' Keeps the dictionary path in ResultListReturnFile so that MenuItem46 can switch back to
+        ' it. The result list becomes the open file.
+        ResultListReturnFile = OpenTextDir1
         OpenTextDir1 = OpenDataDir & "DicSearchResultList.dtc"
 
         k = 0
@@ -319,7 +319,7 @@ Partial Public Class smartesalemain
         Menu = MainMenu11
 
         ' Saving one entry or the whole list is offered only when a target file is set.
-        If FillerTimeDir = "" Then
+        If PhraseSaveFile = "" Then
             MenuItem49.Enabled = False
             MenuItem51.Enabled = False
         Else
@@ -334,8 +334,8 @@ Partial Public Class smartesalemain
         InCode = 3
         ' Returns to the dictionary saved by the last search and forgets that saved path. GotNo1
         ' goes back to 0, where a search set it to 1.
-        OpenTextDir1 = FillerS33
-        FillerS33 = ""
+        OpenTextDir1 = ResultListReturnFile
+        ResultListReturnFile = ""
         k = 0
         Do
             DisPlayNo(k) = ""
@@ -351,7 +351,7 @@ Partial Public Class smartesalemain
         Dim k As Integer
         Dim k1 As Integer
         Dim ReadString As String
-        If FillerTimeDir = "" Then
+        If PhraseSaveFile = "" Then
             Filler = FillerSeqNoAdd("File not found", ThisYear)
             MsgBox(Filler, 0, Smes1)
             Exit Sub
@@ -359,12 +359,12 @@ Partial Public Class smartesalemain
         Try
             Dim fw As StreamWriter
             ' Opens the target file in append mode, so earlier saved entries are kept.
-            fw = New StreamWriter(FillerTimeDir, True, System.Text.Encoding.UTF8)
+            fw = New StreamWriter(PhraseSaveFile, True, System.Text.Encoding.UTF8)
             Dim TimeString As String
             Dim TimeString2 As String
             TimeString = EditFillerText
             ' The same line layout as the result list applies. The prefix runs to three characters
-            ' past the double space, the suffix runs from "=", and the new hex TimeSeqNo goes
+            ' past the double space, the suffix runs from "=", and the new hex NextPhraseNo goes
             ' between them. A missing "=" throws and ends in the error message.
             k = EditFillerText.IndexOf("  ")
             k1 = EditFillerText.IndexOf("=")
@@ -372,11 +372,11 @@ Partial Public Class smartesalemain
             TimeString = EditFillerText.Substring(0, k + 3)
             TimeString2 = EditFillerText.Substring(k1)
 
-            ReadString = Hex(TimeSeqNo)
+            ReadString = Hex(NextPhraseNo)
             fw.Write(TimeString & ReadString & TimeString2 & vbCrLf)
             fw.Close()
             ' The counter advances only after the line has been written.
-            TimeSeqNo = TimeSeqNo + 1
+            NextPhraseNo = NextPhraseNo + 1
             Filler = FillerSeqNoAdd("Save successful", ThisYear)
             MsgBox(Filler, 0, Smes1)
         Catch ex As Exception
@@ -393,7 +393,7 @@ Partial Public Class smartesalemain
         Dim TimeString4 As String
         Dim k As Integer
         Dim k1 As Integer
-        If FillerTimeDir = "" Then
+        If PhraseSaveFile = "" Then
             Filler = FillerSeqNoAdd("File not found", ThisYear)
             MsgBox(Filler, 0, Smes1)
             Exit Sub
@@ -405,10 +405,10 @@ Partial Public Class smartesalemain
         Try
             sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             Dim fw As StreamWriter
-            fw = New StreamWriter(FillerTimeDir, True, System.Text.Encoding.UTF8)
+            fw = New StreamWriter(PhraseSaveFile, True, System.Text.Encoding.UTF8)
             ' Appends every line of the open file, normally the result list, renumbering each with
-            ' the running TimeSeqNo. If a line fails, the lines already written stay in the target
-            ' and the counter keeps its advance.
+            ' the running NextPhraseNo. If a line fails, the lines already written stay in the
+            ' target and the counter keeps its advance.
             Do While sr23.Peek() <> -1
                 TimeString = sr23.ReadLine.ToString
                 k = TimeString.IndexOf("  ")
@@ -416,9 +416,9 @@ Partial Public Class smartesalemain
 
                 TimeString2 = TimeString.Substring(0, k + 3)
                 TimeString4 = TimeString.Substring(k1)
-                TimeString1 = Hex(TimeSeqNo)
+                TimeString1 = Hex(NextPhraseNo)
                 fw.Write(TimeString2 & TimeString1 & TimeString4 & vbCrLf)
-                TimeSeqNo = TimeSeqNo + 1
+                NextPhraseNo = NextPhraseNo + 1
             Loop
             sr23.Close()
             fw.Close()

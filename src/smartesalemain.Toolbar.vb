@@ -120,9 +120,10 @@ Partial Public Class smartesalemain
                     GotNo1 = 1
 
                 Else
-                    ' An empty FillerS33 gives MainMenu6, where buttons 6 to 8 stay visible unless
-                    ' the file is ".dtc". Otherwise MainMenu11 is shown with them always hidden.
-                    If FillerS33 = "" Then
+                    ' An empty ResultListReturnFile gives MainMenu6, where buttons 6 to 8 stay visible
+                    ' unless the file is ".dtc". Otherwise MainMenu11 is shown with them always
+                    ' hidden.
+                    If ResultListReturnFile = "" Then
                         GotNo1 = 0
                         ToolBarT()
                         Menu = MainMenu6
@@ -132,8 +133,8 @@ Partial Public Class smartesalemain
                             ToolBar1.Buttons(7).Visible = False
                             ToolBar1.Buttons(8).Visible = False
                             ' MenuItem14, like MenuItem49 and MenuItem51 below, is enabled only
-                            ' when FillerTimeDir is set.
-                            If FillerTimeDir = "" Then
+                            ' when PhraseSaveFile is set.
+                            If PhraseSaveFile = "" Then
                                 MenuItem14.Enabled = False
                             Else
                                 MenuItem14.Enabled = True
@@ -141,7 +142,7 @@ Partial Public Class smartesalemain
 
                         Else
 
-                            If FillerTimeDir = "" Then
+                            If PhraseSaveFile = "" Then
                                 MenuItem14.Enabled = False
                             Else
                                 MenuItem14.Enabled = True
@@ -155,7 +156,7 @@ Partial Public Class smartesalemain
                         ToolBar1.Buttons(7).Visible = False
                         ToolBar1.Buttons(8).Visible = False
                         Menu = MainMenu11
-                        If FillerTimeDir = "" Then
+                        If PhraseSaveFile = "" Then
                             MenuItem49.Enabled = False
                             MenuItem51.Enabled = False
                         Else
@@ -178,7 +179,7 @@ Partial Public Class smartesalemain
                 ' only after InitDraw31.
                 GotNo1 = 1
                 VScrollBar2.Value = 0
-                UpButtom = 0
+                SelectedRow = 0
                 Countd1 = 0
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 ' Reading starts at offset 3, which is also the lowest line start any scan below
@@ -202,7 +203,7 @@ Partial Public Class smartesalemain
                 Else
                     GotNo1 = 1
                     VScrollBar2.Value = 0
-                    UpButtom = 0
+                    SelectedRow = 0
                     Countd1 = 0
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                     sr23.BaseStream.Position = 3
@@ -215,8 +216,8 @@ Partial Public Class smartesalemain
             Case 4 'down
                 GotNo1 = 1
                 ' Paging forward by five lines is allowed only while Countd1 is at least 11 below
-                ' ButtomRecord. Otherwise the final page is shown directly.
-                If Countd1 <= (ButtomRecord - 11) Then
+                ' BottomRecord. Otherwise the final page is shown directly.
+                If Countd1 <= (BottomRecord - 11) Then
 
                     sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
@@ -252,7 +253,7 @@ Partial Public Class smartesalemain
                     ' Fewer than five line breaks remain in the bytes read, so the view jumps to
                     ' the final page instead by scanning back from LGrid1.
                     If SeekPos0 < 0 Then
-                        UpButtom = 5
+                        SelectedRow = 5
                         FindId = LGrid1
                         ' The backward window always ends at LGrid1. When LGrid1 is below 5120 the
                         ' window starts at 0 and holds LGrid1 bytes.
@@ -365,7 +366,7 @@ Partial Public Class smartesalemain
 
 
                 Else
-                    UpButtom = 5
+                    SelectedRow = 5
                     FindId = LGrid1
                     SeekPos = FindId - 5120
                     BufferAmount = 5120
@@ -554,9 +555,9 @@ Partial Public Class smartesalemain
 
                 End If
 
-                ' A hit within 6 records of ButtomRecord, or no hit at all, shows the final page
+                ' A hit within 6 records of BottomRecord, or no hit at all, shows the final page
                 ' instead of putting the hit at the top.
-                If Countd1 >= (ButtomRecord - 6) Or SeekPos0 < 0 Then
+                If Countd1 >= (BottomRecord - 6) Or SeekPos0 < 0 Then
 
                     FindId = LGrid1
                     SeekPos = FindId - 5120
@@ -622,7 +623,7 @@ Partial Public Class smartesalemain
 
                 End If
 
-                UpButtom = 0
+                SelectedRow = 0
 
                 InitDraw31()
 
@@ -767,7 +768,7 @@ Partial Public Class smartesalemain
                 ' instead.
                 If Countd1 <= 6 Or SeekPos0 < 0 Then
 
-                    UpButtom = 0
+                    SelectedRow = 0
 
                     Countd1 = 0
 
@@ -781,7 +782,7 @@ Partial Public Class smartesalemain
                     FillerSeq = sr23.ReadLine().ToString()
 
                 End If
-                UpButtom = 0
+                SelectedRow = 0
 
                 InitDraw31()
 
@@ -913,7 +914,7 @@ Partial Public Class smartesalemain
 
                 ' Same rule as for the first search: a hit near the end, or none, shows the final
                 ' page.
-                If Countd1 >= (ButtomRecord - 6) Or SeekPos0 < 0 Then
+                If Countd1 >= (BottomRecord - 6) Or SeekPos0 < 0 Then
 
                     FindId = LGrid1
                     SeekPos = FindId - 5120
@@ -980,7 +981,7 @@ Partial Public Class smartesalemain
 
                 End If
 
-                UpButtom = 0
+                SelectedRow = 0
 
                 InitDraw31()
 

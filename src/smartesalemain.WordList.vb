@@ -267,17 +267,17 @@ Partial Public Class smartesalemain
         FiArrx = "                          "
         Bmp2 = Nothing
         Bmp2 = New Bitmap(672, 1500)
-        UpButtom = 0 : Count = 0
+        SelectedRow = 0 : Count = 0
         Count = DataSeqNo33
-        ' Keeps six rows in view: near the end the top is pinned at ButtomRecord - 6 and the
-        ' selection moves down instead. With ButtomRecord = 100 and Count = 97, the top is 94 and
-        ' UpButtom is 3.
-        If Count < ButtomRecord - 6 Then
+        ' Keeps six rows in view: near the end the top is pinned at BottomRecord - 6 and the
+        ' selection moves down instead. With BottomRecord = 100 and Count = 97, the top is 94 and
+        ' SelectedRow is 3.
+        If Count < BottomRecord - 6 Then
             Countd1 = Count
         Else
-            Countd1 = ButtomRecord - 6
+            Countd1 = BottomRecord - 6
             If Count > Countd1 Then
-                UpButtom = Count - Countd1
+                SelectedRow = Count - Countd1
             End If
         End If
         Call BeInitDraw31()
@@ -294,8 +294,8 @@ Partial Public Class smartesalemain
         ListBox1.Visible = False
         If XBot = 0 Then
             If YBot >= 7 Then YBot = 6
-            If YBot >= ButtomRecord Then Exit Sub
-            UpButtom = YBot
+            If YBot >= BottomRecord Then Exit Sub
+            SelectedRow = YBot
             sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
             sr23.BaseStream.Position = DgId1
             FillerSeq = sr23.ReadLine().ToString
@@ -495,7 +495,7 @@ Partial Public Class smartesalemain
         ' A lower Maximum clamps the old Value, and VScrollBar2_ValueChanged copies that into
         ' Countd1, so Countd1 is kept in A across the change.
         A = Countd1
-        VScrollBar2.Maximum = Math.Max(ButtomRecord - 6, 0)
+        VScrollBar2.Maximum = Math.Max(BottomRecord - 6, 0)
         Countd1 = A
         VScrollBar2.Value = Countd1
 
@@ -559,7 +559,7 @@ Partial Public Class smartesalemain
 
         ' Row prefix "B~" marks the selected entry and "W~" the others; the trailing "A~" or "B~"
         ' marks a search match or no match.
-        If UpButtom = 0 Then
+        If SelectedRow = 0 Then
             DisPlayNo(X1) = "B~" + S9
             FillerSeqNotext = Trim(ITXT.Substring(0, ITXT.IndexOf("  ")))
             EditFillerText = ITXT
@@ -648,11 +648,11 @@ Partial Public Class smartesalemain
                 Else
                     S9 = S9 + "B~"
                 End If
-                If A = UpButtom Then
+                If A = SelectedRow Then
                     DisPlayNo(A) = "B~" + S9
                     FillerSeqNotext = Trim(ITXT.Substring(0, ITXT.IndexOf("  ")))
                     EditFillerText = ITXT
-                    Me.Text = "Dic:" + CStr(Countd1 + UpButtom + 1) + "/" + CStr(DataLong33)
+                    Me.Text = "Dic:" + CStr(Countd1 + SelectedRow + 1) + "/" + CStr(DataLong33)
 
                     S9 = Trim(ITXT.Substring(0, ITXT.IndexOf("  ")))
                     S93 = Trim(ITXT.Substring(ITXT.IndexOf("  ") + 2, 1))

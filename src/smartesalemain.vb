@@ -110,15 +110,15 @@ Public Shared Function KernelIoControl(ByVal dwIoControlCode As Integer, _
     'code add March 2011
     Dim Count As Integer = 0
     Dim Countd1 As Integer = 0
-    Dim ButtomRecord As Integer = 0
-    Dim ButtomRecord6 As Integer = 0
-    Dim UpButtom As Integer = 0
+    Dim BottomRecord As Integer = 0
+    Dim BottomRecord6 As Integer = 0
+    Dim SelectedRow As Integer = 0
     'code add April 2011
     Dim InCode As Integer
     'code add May 2011
-    Dim TimeSeqNo As Integer
+    Dim NextPhraseNo As Integer
     Dim FillerSeqNotext As String
-    Dim FillerTimeDir As String
+    Dim PhraseSaveFile As String
     'code add 29 March 2012
     Dim Pg155 As Integer
     'code add 29 May 2012
@@ -129,7 +129,7 @@ Public Shared Function KernelIoControl(ByVal dwIoControlCode As Integer, _
     Dim FillerMeText1 As String
     Dim FillerMeText As String
     Dim FillerS3 As String
-    Dim FillerS33 As String
+    Dim ResultListReturnFile As String
     Dim FillerSeq As String
 
     Dim FillerSort As String
