@@ -84,12 +84,9 @@ Module Module1
     ''' </summary>
     Public Function FillerSeqNoAdd(ByVal SeqNoS As String, ByVal SeqNoL As String) As String
         Dim sr As StreamReader
-        Dim Enter1 As String = "                          "
 		Dim stringSequence() As Byte
-		Dim Enter(1) As Byte
 		Dim TemEndCount As Integer
 		Dim EndTemp As Integer
-		Dim Temp2 As Integer
 		Dim Temp3 As Integer
 		Dim Temp4 As Integer
 		Dim Temp5 As Integer
@@ -107,12 +104,9 @@ Module Module1
 		If SeqNoL Is Nothing Then
 			FillerSeqNoAdd = SeqNoS
 		Else
-			Enter = System.Text.Encoding.UTF8.GetBytes(vbCr)
 			Dim Enter2(1) As Byte
 			Enter2 = System.Text.Encoding.UTF8.GetBytes(vbLf)
             Dim Enter3(1) As Byte
-            Dim Enter4S(1) As Byte
-            Enter4S = System.Text.Encoding.UTF8.GetBytes("#")
 			
 			Dim sBaseDirectorys As String
             
@@ -134,7 +128,6 @@ Module Module1
 			
 			ReDim stringSequence(100001)
 			
-			Temp2 = 0
 			Temp4 = 0
 			sr = New StreamReader(TempL, System.Text.Encoding.UTF8)
 			Temp4 = sr.BaseStream.Length

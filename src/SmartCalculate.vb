@@ -284,10 +284,6 @@ Public Class SmartCalculate
     ''' </summary>
     Function CheckCal(ByVal sTr As String) As Int16
 
-        Dim NSolet As Int16
-        Dim OSolet As Int16
-        NSolet = 0
-        OSolet = 0
 
         If (sTr.IndexOf("@") >= 0) Then
             CheckCal = 1

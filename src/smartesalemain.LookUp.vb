@@ -206,23 +206,18 @@ Partial Public Class smartesalemain
     ''' Looks up the typed text and positions the word list on the first entry at or after it.
     ''' </summary>
     Function TextString4()
-        Dim FillerS7 As String
         Dim FillerI2 As Integer
         Dim FillerByte() As Byte
         Dim FillerB1 As Integer ' For begin location
         Dim FillerB2 As Integer ' For begin location
         Dim FillerE1 As Integer ' For end location
-        Dim FillerE2 As Integer ' For end location
         Dim FillerSL As Integer ' For stream length
-        Dim FillerEP As Integer ' End vertical position
         Dim FillerI1 As Integer ' Loop variables
         Dim FillerI3 As Integer ' Loop variables
         Dim FillerI4 As Integer ' Text String Length
-        Dim FillerS3 As String
         Dim FillerS4 As String ' Temp string variable
         Dim FillerS5 As String ' Temp string variable
-        Dim FillerS11, FillerS12 As String
-        FillerS11 = "                          "
+        Dim FillerS12 As String
         Dim FillerByte2 As Byte() = New Byte(1) {}
         Dim FillerByte3 As Byte() = New Byte(1) {}
         Dim FillerByte4 As Byte() = New Byte(1) {}
@@ -231,7 +226,6 @@ Partial Public Class smartesalemain
         Dim FillerByte5 As Byte() = New Byte(1) {}
         Dim FillerI5 As Integer
         FillerSL = 0
-        Dim MString As String
         ' After the unregistered date has passed, only the first two letters are searched. GotNo1
         ' is raised while trimming, so the text change does not re-enter this routine.
         If NoReg = 1 And Now.Date > NoRegDate Then
@@ -262,7 +256,6 @@ Partial Public Class smartesalemain
                     Call InitDraw31()
                 End If
             Else
-                MString = now.Second
                 ' File Open for reading
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 FillerSL = sr23.BaseStream.Length
@@ -288,9 +281,6 @@ Partial Public Class smartesalemain
                 FillerByte5 = System.Text.Encoding.UTF8.GetBytes(FillerS5)
                 FillerI4 = FillerS5.Length
                 FillerS4 = FillerS5
-                FillerS3 = FillerS5
-                FillerS7 = FillerS5
-                FillerE2 = 0
                 FillerB2 = 0
                 FillerI2 = 0
                 FillerI5 = 0
@@ -302,7 +292,6 @@ Partial Public Class smartesalemain
                     ' usually falls inside a line, so the two scans below widen it to the whole
                     ' record around it.
                     FillerI3 = Fix((FillerB2 + FillerE1) / 2)
-                    FillerEP = FillerI3
                     FillerI1 = 0
                     FillerI1 = 0
                     FillerI2 = 0
@@ -342,7 +331,6 @@ Partial Public Class smartesalemain
                     sr23.Close()
                     sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 Loop While FillerB2 + 1 < FillerE1
-                MString = MString & "/" & now.Second
                 sr23.Close()
                 sr23 = New System.IO.StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
                 ' The record from the last probe is compared once more. It is either the last
@@ -381,7 +369,6 @@ Partial Public Class smartesalemain
                     FillerSeq = FillerS4
                     FillerS12 = FillerS4.Substring(0, FillerS4.IndexOf("  "))
                 End If
-                MString = MString & "/" & now.Second
                 FillerB1 = FillerS4.IndexOf("  ") + 3
                 FillerE1 = FillerS4.IndexOf("=")
                 FillerS5 = FillerS4.Substring(FillerB1, FillerE1 - FillerB1)
@@ -415,7 +402,6 @@ Partial Public Class smartesalemain
                 Call InitDraw31()
             End If
         End If
-        MString = MString & "/" & Now.Second
 
     End Function
 

@@ -202,7 +202,6 @@ Partial Public Class smartesalemain
             ' The scan starts 3 bytes before the end, skipping the final line break, and walks
             ' back to the previous LF byte (10).
             Dim StPtr As Integer = CType(sr23.BaseStream.Length - 3, Int32)
-            Dim commu1 As Integer = StPtr
             Dim zo0, zo1 As String
             Do
                 sr23.BaseStream.Seek(StPtr, SeekOrigin.Begin)

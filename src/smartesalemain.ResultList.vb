@@ -11,10 +11,8 @@ Partial Public Class smartesalemain
         Dim k7 As Integer
         Dim k10 As Integer
 
-        Dim TimeString As String
         Dim TimeString1 As String
         Dim ReadIntString As String
-        Dim ReadLine1 As String = "                          "
         Dim ReadString As String
         Dim Temp(1) As Byte
         Temp = System.Text.Encoding.UTF8.GetBytes(Chr(13))
@@ -101,7 +99,6 @@ Partial Public Class smartesalemain
         sr23 = New StreamReader(OpenTextDir1, System.Text.Encoding.UTF8)
         ' The result list is overwritten, not appended, on every search.
         fw = New StreamWriter(OpenDataDir & "DicSearchResultList.dtc", False, System.Text.Encoding.UTF8)
-        TimeString = Now.Minute & ":" & Now.Second
 
         If m = 1 Then      'English language
             ReadString1 = DirS0.ToUpper
@@ -237,7 +234,6 @@ Partial Public Class smartesalemain
             Loop While i < i1
         End If
         sr23.Close()
-        TimeString = TimeString & "-" & Now.Minute & ":" & Now.Second
 
         k = 0
         Do
@@ -277,7 +273,6 @@ Partial Public Class smartesalemain
             k = k + 1
         Loop While k <= 1024
 
-        TimeString = TimeString & "-" & Now.Minute & ":" & Now.Second
 
         fw.Close()
         TempDir = Nothing

@@ -13,9 +13,8 @@ Partial Public Class smartesalemain
     Inherits System.Windows.Forms.Form
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
 
-        Dim CS As Int16
 
-        Dim SendAmount, BufferAmount As Integer
+        Dim BufferAmount As Integer
 
         Dim FindId, FindId1, FindId2 As Integer
 
@@ -42,9 +41,7 @@ Partial Public Class smartesalemain
 
         buffer26 = System.Text.Encoding.UTF8.GetBytes(Chr(10))
 
-        SendAmount = ERROR_NOT_SUPPORTED
 
-        CS = ToolBar1.Buttons.IndexOf(e.Button)
 
         Select Case ToolBar1.Buttons.IndexOf(e.Button)
 

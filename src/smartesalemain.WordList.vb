@@ -263,8 +263,6 @@ Partial Public Class smartesalemain
 
     End Function
     Public Function DisDraw31()
-        Dim FiArrx As String
-        FiArrx = "                          "
         Bmp2 = Nothing
         Bmp2 = New Bitmap(672, 1500)
         SelectedRow = 0 : Count = 0
@@ -336,8 +334,6 @@ Partial Public Class smartesalemain
         ListBox1.Visible = False
     End Sub
     Private Sub VScrollBar2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
-        Dim FiArrx As String
-        FiArrx = "                             "
 
         Countd1 = VScrollBar2.Value
         ' InitDraw31 sets VScrollBar2.Value, which raises this event again; GotNo1 is 1 during a
@@ -349,7 +345,7 @@ Partial Public Class smartesalemain
     End Sub
 
     Public Function BeInitDraw31()
-        Dim K3, K4, K5, S5, S6, FiArrx, S7, SA7 As String
+        Dim K3, K4, S5, S6, FiArrx, S7, SA7 As String
         Dim SA1() As Byte
         Dim Start1, Finish1, Start2, Find1, KB, KC, KD, KE, KF, ChangeId, ChangeId1 As Integer
         FiArrx = "                          "
@@ -423,7 +419,6 @@ Partial Public Class smartesalemain
             ' order equals numeric order: "     A" sorts before "    10" because a space sorts
             ' before any digit.
             If SA7 = K3 Then
-                K5 = S7.Substring(S7.IndexOf("=") + 1)
                 KB = 1
                 Exit Do
             End If
@@ -482,8 +477,7 @@ Partial Public Class smartesalemain
 
         Dim ITXT As String
         Dim S2 As System.Drawing.Graphics
-        Dim Rand As New Random
-        Dim S9, S91, S92, S93, S94, S95, s96 As String
+        Dim S9, S91, S92, S93, S94, S95 As String
         Dim DP1 As String()
         Dim DP0 As Integer
         ' Set first so the scrollbar changes below do not start a nested redraw.
@@ -530,7 +524,6 @@ Partial Public Class smartesalemain
         DP1(0) = S9 : DP1(1) = "(" : DP1(2) = ITXT.Substring(ITXT.IndexOf("=") + 1, 1) : DP1(3) = ")~" : DP1(4) = Trim(ITXT.Substring((ITXT.IndexOf("=") + 2))) : DP1(5) = "~"
         S9 = String.Concat(DP1)
 
-        s96 = Trim(ITXT.Substring(0, ITXT.IndexOf("  ")))
 
         If DirS0 <> "" Then
 
@@ -624,7 +617,6 @@ Partial Public Class smartesalemain
                 End Select
 
                 S9 = S9 + "(" + ITXT.Substring(ITXT.IndexOf("=") + 1, 1) + ")~" + Trim(ITXT.Substring((ITXT.IndexOf("=") + 2))) + "~"
-                s96 = Trim(ITXT.Substring(0, ITXT.IndexOf("  ")))
 
                 If DirS0 <> "" Then
 
