@@ -190,9 +190,9 @@ Public Class SmartCalculate
         QuantityNO = 36
 
         Dim i As Integer
-        WideNO = Fix(40)
+        WideNO = 40
 
-        SubWideNO = Fix(38)
+        SubWideNO = 38
         Dim g As Graphics = Graphics.FromImage(Bmp2)
 
         LineNo = 6
