@@ -465,7 +465,7 @@ Partial Public Class smartesalemain
 
     End Sub
 
-    Public Function ReadSearch(Pst1 As String) As Integer
+    Public Function FindAllSearchTerms(Pst1 As String) As Integer
 
         Dim Pos1 As Short
         Dim T1 As String
@@ -495,9 +495,9 @@ Partial Public Class smartesalemain
             End If
         End If
         If Pk = 0 Then
-            ReadSearch = 0
+            FindAllSearchTerms = 0
         Else
-            ReadSearch = -1
+            FindAllSearchTerms = -1
         End If
 
     End Function

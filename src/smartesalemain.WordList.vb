@@ -527,10 +527,11 @@ Partial Public Class smartesalemain
 
         If DirS0 <> "" Then
 
-            ' A "+" after the first character hands the match test to ReadSearch, where 0 means a
-            ' match; otherwise the test is a case-insensitive substring search of the whole line.
+            ' A "+" after the first character hands the match test to FindAllSearchTerms, where 0
+            ' means a match; otherwise the test is a case-insensitive substring search of the whole
+            ' line.
             If DirS0.IndexOf("+") > 0 Then
-                DP0 = ReadSearch(ITXT)
+                DP0 = FindAllSearchTerms(ITXT)
                 If DP0 = 0 Then
                     S9 = S9 + "A~"
                 Else
@@ -621,7 +622,7 @@ Partial Public Class smartesalemain
                 If DirS0 <> "" Then
 
                     If DirS0.IndexOf("+") > 0 Then
-                        DP0 = ReadSearch(ITXT)
+                        DP0 = FindAllSearchTerms(ITXT)
                         If DP0 = 0 Then
                             S9 = S9 + "A~"
                         Else
