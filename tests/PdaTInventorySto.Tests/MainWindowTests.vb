@@ -87,7 +87,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub LastTrialDayStillRunsTheGuardedJobs()
+    Public Sub LastTrialDayStillRunsTheGuardedCommands()
         Using main As smartesalemain = StartMain(Date.Today.AddDays(-7))
             Assert.Equal("Trail 0/7", main.Text)
             Assert.Empty(Messages(Sub() main.MenuItem8.PerformClick()))
@@ -96,7 +96,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AfterTheTrialTheGuardedJobsRefuseAndLookUpKeepsTwoLetters()
+    Public Sub AfterTheTrialTheGuardedCommandsRefuseAndLookUpKeepsTwoLetters()
         Using main As smartesalemain = StartMain(Date.Today.AddDays(-8))
             Assert.Equal("Expired", main.Text)
             Const Refusal As String = "Only run in registered mode"
