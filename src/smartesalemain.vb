@@ -246,7 +246,6 @@ Public Shared Function KernelIoControl(ByVal dwIoControlCode As Integer, _
 
 
     'code add 10 sep 2011
-    Private Const ERROR_NOT_SUPPORTED As Int32 = 50
     ''' <summary>
     ''' Win32 error codes a failed KernelIoControl can leave: 50 means the device does not support
     ''' the request, 122 means lpOutBuf was too small for the result.
